@@ -1,0 +1,5 @@
+' Selects the fixed folder address that List.Load(listId, type) builds from.
+Public Enum ListType
+    Classlist
+    Valuelist
+End Enum

@@ -1,0 +1,34 @@
+using Autodesk.Revit.DB;
+using Autodesk.Revit.DB.Architecture;
+using Autodesk.Revit.DB.Structure;
+using Autodesk.Revit.UI.Selection;
+using Autodesk.Revit.UI;
+using Galberix.Fi2express;
+
+namespace Pelrazo.Classes
+{
+  public class ACElementsFilter : ISelectionFilter
+  {
+    private Document _Document = null;
+
+    public ACElementsFilter(Document Document)
+    {
+      _Document = Document;
+    }
+
+    public bool AllowElement(Element pElement)
+    {
+      return (pElement is Wall
+        || pElement is Room
+        || pElement.Category.Name == "Doors"
+        || pElement.Category.Name == "Windows");
+    }
+
+    public bool AllowReference(Reference pReference, XYZ point)
+    {
+      Element element = _Document.GetElement(pReference);
+      GeometryObject geometryObject = element.GetGeometryObjectFromReference(pReference);
+      return (geometryObject != null && geometryObject is Face);
+    }
+  }
+}

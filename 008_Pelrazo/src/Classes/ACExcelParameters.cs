@@ -1,0 +1,52 @@
+using Autodesk.Revit.DB;
+using Excel;
+using System.Collections.ObjectModel;
+using System.Data;
+using System.IO;
+
+namespace Pelrazo.Classes
+{
+  public class ACExcelParameters : ObservableCollection<ACExcelRowParameters>
+  {
+    public ACExcelParameters()
+    {
+    }
+
+    public void ReadExcel(string pExcelPathFile)
+    {
+      this.Clear();
+
+      FileStream fileStream = File.Open(pExcelPathFile, FileMode.Open, FileAccess.Read);
+      IExcelDataReader excelReader = ExcelReaderFactory.CreateOpenXmlReader(fileStream);
+      excelReader.IsFirstRowAsColumnNames = true;
+      DataSet dataSet = excelReader.AsDataSet();
+      if (dataSet == null) return;
+      DataTableCollection dataTableCollection = dataSet.Tables;
+      if (dataTableCollection.Count == 0) return;
+      DataTable dataTable = dataTableCollection[0];
+      DataColumnCollection dataTableColumns = dataTable.Columns;
+      DataRowCollection dataTableRows = dataTable.Rows;
+      ACExcelRowParameters excelRowParameters = new ACExcelRowParameters();
+      int columnIndex = 0;
+      foreach (DataColumn dataTableColumn in dataTableColumns)
+      {
+        if (!dataTableColumn.Caption.StartsWith("Column" + columnIndex))
+          excelRowParameters.Add(new ACExcelParameter() { ParameterName = dataTableColumn.Caption });
+        columnIndex++;
+      }
+      foreach (DataRow dataTableRow in dataTableRows)
+      {
+        var rowParameters = excelRowParameters.Clone();
+        for (int i = 0; i < rowParameters.Count; i++)
+        {
+          var parameter = rowParameters[i];
+          parameter.ParameterValue = dataTableRow[parameter.ParameterName].ToString();
+        }
+          
+        this.Add(rowParameters);
+      }
+
+      excelReader.Close();
+    }
+  }
+}

@@ -1,0 +1,44 @@
+namespace Pelrazo.Commands
+{
+    using System;
+    using Pelrazo.Classes;
+    using Pelrazo.Forms;
+    using Autodesk.Revit.Attributes;
+    using Autodesk.Revit.DB;
+    using System.Windows.Forms;
+
+    [Transaction(TransactionMode.Manual)]
+    [Regeneration(RegenerationOption.Manual)]
+    [Journaling(JournalingMode.UsingCommandData)]
+    public class ACCommandCreateGUIDs : Autodesk.Revit.UI.IExternalCommand
+    {
+        public Autodesk.Revit.UI.Result Execute(Autodesk.Revit.UI.ExternalCommandData pExternalCommandData
+            , ref string message
+            , Autodesk.Revit.DB.ElementSet pElements)
+        {
+            ACApplication.ExternalCommandData = pExternalCommandData;
+
+            try
+            {
+                #region Issue TimeLimited expired version
+
+                ACLicenseManager wACLicManager = new ACLicenseManager();
+
+                if (!wACLicManager.IsValidApplicationLicense_ElseShowMessageShowSettings()) return Autodesk.Revit.UI.Result.Succeeded;
+
+                #endregion Issue TimeLimited expired version
+
+                FrmCreateGUIDs wFrmCreateGUIDs = new FrmCreateGUIDs();
+                wFrmCreateGUIDs.StartPosition = FormStartPosition.CenterScreen;
+                wFrmCreateGUIDs.ShowDialog();
+            }
+            catch (Exception ex)
+            {
+ 
+                ACHelper.ShowExceptionInfo(ex);
+            }
+
+            return Autodesk.Revit.UI.Result.Succeeded;
+        }
+    }
+}
