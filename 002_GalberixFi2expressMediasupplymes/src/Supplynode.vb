@@ -35,14 +35,14 @@ Public Class Supplynode
     ''' <summary>
     ''' Starts as Nothing, and XmlSerializer leaves the element out until a contract is set.
     ''' </summary>
-    Private mPurchContract As Galberix.Fi2express.Contract.PurchContract
+    Private mPurchContract As Galberix.Fi2express.PurchContract
     <System.Xml.Serialization.XmlElement("fi2purchcontract")> _
-    Public Property PurchContract() As Galberix.Fi2express.Contract.PurchContract
+    Public Property PurchContract() As Galberix.Fi2express.PurchContract
         Get
             Return mPurchContract
         End Get
 
-        Set(value As Galberix.Fi2express.Contract.PurchContract)
+        Set(value As Galberix.Fi2express.PurchContract)
             mPurchContract = value
         End Set
     End Property

@@ -115,3 +115,25 @@ Public Class MissionDescrCollection
     Inherits Fi2ObjectCollection(Of MissionDescr)
 
 End Class
+
+' The remaining items a Relation can point to: each is a named and described standard object.
+<Fi2Serializable("activity")> Public Class Activity : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("activityarea")> Public Class ActivityArea : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("activityevent")> Public Class ActivityEvent : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("activityperf")> Public Class ActivityPerf : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("activityplan")> Public Class ActivityPlan : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("activityspace")> Public Class ActivitySpace : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("assessmentunit")> Public Class AssessmentUnit : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("businessidea")> Public Class BusinessIdea : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("3dpropertyspace")> Public Class ThreeDPropertySpace : Inherits NamedAndDescribedStandardBase : End Class
+<Fi2Serializable("vision")> Public Class Vision : Inherits NamedAndDescribedStandardBase : End Class
+Public Class ActivityCollection : Inherits Fi2ObjectCollection(Of Activity) : End Class
+Public Class ActivityAreaCollection : Inherits Fi2ObjectCollection(Of ActivityArea) : End Class
+Public Class ActivityEventCollection : Inherits Fi2ObjectCollection(Of ActivityEvent) : End Class
+Public Class ActivityPerfCollection : Inherits Fi2ObjectCollection(Of ActivityPerf) : End Class
+Public Class ActivityPlanCollection : Inherits Fi2ObjectCollection(Of ActivityPlan) : End Class
+Public Class ActivitySpaceCollection : Inherits Fi2ObjectCollection(Of ActivitySpace) : End Class
+Public Class AssessmentUnitCollection : Inherits Fi2ObjectCollection(Of AssessmentUnit) : End Class
+Public Class BusinessIdeaCollection : Inherits Fi2ObjectCollection(Of BusinessIdea) : End Class
+Public Class ThreeDPropertySpaceCollection : Inherits Fi2ObjectCollection(Of ThreeDPropertySpace) : End Class
+Public Class VisionCollection : Inherits Fi2ObjectCollection(Of Vision) : End Class

@@ -45,6 +45,7 @@ Module modSerialization
     ''' is read as a string. When the reader is on a different element it returns Nothing and does
     ''' not move, so the caller can try the next optional name.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalStringElement(ByVal reader As XmlReader, ByVal name As String, ByVal elementType As Type) As Object
         ' Read value "name" of property "element" if property value "elementType" is of type "string" (reference)
         If reader.LocalName = name Then
@@ -275,6 +276,7 @@ Module modSerialization
     ''' </summary>
     ''' <param name="reader">XML Reader</param>
     ''' <param name="name">Name of the Xml element</param>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalStringElement(ByVal reader As System.Xml.XmlReader, ByVal name As String) As String
         ' Read value "name" of property "element"
         If reader.LocalName = name Then
@@ -290,6 +292,7 @@ Module modSerialization
     ''' Unlike the Sub overloads, this returns the new instance, or Nothing when the reader is on
     ''' another element. The type needs a public parameterless constructor.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalElement(ByVal reader As System.Xml.XmlReader, ByVal name As String, ByVal elementType As System.Type) As Object
         Dim mObj As Object = Nothing
         If reader.LocalName = name Then
@@ -307,6 +310,7 @@ Module modSerialization
     ''' The collection is created on the first item only, so no matching items returns Nothing, not
     ''' an empty collection.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalCollection(ByVal reader As System.Xml.XmlReader, ByVal name As String, ByVal itemName As String, ByVal collectionType As Type) As Object
         Dim mOptObjColl As Object = Nothing
         Dim mObj As Object
@@ -361,6 +365,7 @@ Module modSerialization
     ''' <summary>
     ''' Only a Text node is read. An element or CDATA node returns Nothing.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalContent(ByVal reader As XmlReader) As Object
         If reader.MoveToContent = XmlNodeType.Text Then
             Return reader.ReadString()
@@ -368,6 +373,7 @@ Module modSerialization
             Return Nothing
         End If
     End Function
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalContent(ByVal reader As XmlReader, ByVal contentType As Type) As Object
         If reader.MoveToContent = XmlNodeType.Text Then
             Select Case contentType.Name
@@ -389,6 +395,7 @@ Module modSerialization
     ''' Names are matched case-insensitively, and an unknown name throws. An absent element returns
     ''' 0, which is the same as a member whose value is 0.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ReadOptionalEnum(ByVal reader As XmlReader, ByVal name As String, ByVal elementEnum As Type) As Long
         Dim mEnum As Long
         If reader.LocalName = name Then

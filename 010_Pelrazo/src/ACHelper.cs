@@ -669,7 +669,7 @@ namespace Pelrazo
             }
 
             ACSharedParametersManager manager = new ACSharedParametersManager(ACApplication.UIDocument);
-            manager.AddParameterToAllRooms(areaParamsToAdd);
+            manager.AddParametersToAllRooms(areaParamsToAdd);
         }
 
         private static ParameterType GetParameterType(ACXmlParameter pXmlParameter)
@@ -720,8 +720,8 @@ namespace Pelrazo
             try
             {
                 newBound = ACVersionHandler.GetCreateBoundLine(
-                    ACVersionHandler.GetEndPoint(pCurve, pointNum: 0),
-                    ACVersionHandler.GetEndPoint(pCurve, pointNum: 1));
+                    ACVersionHandler.GetEndPoint(pCurve, index: 0),
+                    ACVersionHandler.GetEndPoint(pCurve, index: 1));
             }
             catch 
             {

@@ -125,7 +125,7 @@ namespace PrintSheetsToPdf.Commands
                 WriteLogFile("\tprinting sheet: " + sheetName);
                 if (!PrintSheet(sheetName, _CurrentDocument))
                 {
-                    return;
+                    throw new InvalidOperationException("sheet '" + sheetName + "' was not printed");
                 }
             }
             catch (Exception err)
@@ -140,6 +140,7 @@ namespace PrintSheetsToPdf.Commands
                 else
                 {
                     _CurrentModelIndex += 1;
+                    _CurrentPdfType = PdfType.PdfType2D;
                 }
                 PrintPdf();
             }

@@ -62,7 +62,7 @@ namespace Pelrazo.Classes
         {
             if (this.IsLineSegment) // line segment
             {
-                this.Curve = ACHelper.CreateNewLine(StartPoint, EndPoint);
+                this.Curve = Pelrazo.ACHelper.CreateNewLine(StartPoint, EndPoint);
             }
             else // arc
             {

@@ -1,0 +1,117 @@
+// STAND-IN FOR THE HOST (Autodesk Revit): the user in front of the screen. Windows the
+// add-in opens are real WinForms windows (under Xvfb here); when a modal one opens, this
+// prints what it shows and takes the user's answer from a line of input:
+//   - a folder browser: the path of the folder to pick (walked to through its tree, then OK);
+//   - any other window: the text of the button to click ("Yes", "OK", ...).
+// End of input closes the window as its close box does.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+
+namespace RevitHost
+{
+    public sealed class ScreenUser : IDisposable
+    {
+        private readonly TextReader _answers;
+        private readonly TextWriter _log;
+        private readonly HashSet<Form> _seen = new HashSet<Form>();
+
+        public ScreenUser(TextReader answers, TextWriter log)
+        {
+            _answers = answers;
+            _log = log;
+            Application.Idle += OnIdle;
+        }
+
+        public void Dispose()
+        {
+            Application.Idle -= OnIdle;
+        }
+
+        private void OnIdle(object sender, EventArgs e)
+        {
+            Form form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !_seen.Contains(f));
+            if (form == null)
+            {
+                return;
+            }
+            _seen.Add(form);
+            TreeView tree = All(form).OfType<TreeView>().FirstOrDefault();
+            FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+            _log.WriteLine("[screen] window '" + form.Text + "'" + (text == null ? "" : ": " + text.GetValue(form)) +
+                " buttons: " + string.Join(", ", All(form).OfType<Button>().Select(b => b.Text)));
+            string answer = _answers.ReadLine();
+            if (answer == null)
+            {
+                _log.WriteLine("[user] closes the window");
+                form.Close();
+                return;
+            }
+            _log.WriteLine("[user] " + answer);
+            if (tree != null && tree.Nodes.Count > 0 && form.AcceptButton != null)
+            {
+                TreeNode node = FindFolder(tree, answer.Trim());
+                if (node == null)
+                {
+                    _log.WriteLine("[screen] no such folder in the tree; the user cancels");
+                    form.Close();
+                    return;
+                }
+                tree.SelectedNode = node;
+                ((Button)form.AcceptButton).PerformClick();
+                return;
+            }
+            Button button = All(form).OfType<Button>().FirstOrDefault(b => b.Text.Replace("&", "") == answer.Trim());
+            if (button == null)
+            {
+                _log.WriteLine("[screen] no such button; the user closes the window");
+                form.Close();
+                return;
+            }
+            button.PerformClick();
+        }
+
+        // walks a folder browser's tree to the folder as a user does: "My Computer", a drive, then each folder name
+        private static TreeNode FindFolder(TreeView tree, string path)
+        {
+            string[] parts = Path.GetFullPath(path).Split(new[] { Path.DirectorySeparatorChar }, StringSplitOptions.RemoveEmptyEntries);
+            foreach (TreeNode computer in tree.Nodes[0].Nodes.Cast<TreeNode>().Where(n => n.Text == "My Computer"))
+            {
+                computer.Expand();
+                foreach (TreeNode drive in computer.Nodes)
+                {
+                    TreeNode node = drive;
+                    foreach (string part in parts)
+                    {
+                        node.Expand();
+                        node = node.Nodes.Cast<TreeNode>().FirstOrDefault(n => n.Text == part);
+                        if (node == null)
+                        {
+                            break;
+                        }
+                    }
+                    if (node != null)
+                    {
+                        return node;
+                    }
+                }
+            }
+            return null;
+        }
+
+        private static IEnumerable<Control> All(Control parent)
+        {
+            foreach (Control c in parent.Controls)
+            {
+                yield return c;
+                foreach (Control k in All(c))
+                {
+                    yield return k;
+                }
+            }
+        }
+    }
+}
