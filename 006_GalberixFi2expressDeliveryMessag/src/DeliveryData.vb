@@ -163,7 +163,7 @@ Public Class DeliveryData
     ''' </summary>
     Public Function SetDocumentLink(ByVal link As String) As Document
         Dim lDocument As Document = New Document
-        lDocument.DocumentType = DocumentChoiceType.Link
+        lDocument.DocumentType = DocumentChoiceType.fi2document_link
         lDocument.DocumentValue = link
         mDeliverableDocument = lDocument
         Return lDocument
@@ -171,7 +171,7 @@ Public Class DeliveryData
 
     Public Function SetDocumentBase64(ByVal data As String) As Document
         Dim lDocument As Document = New Document
-        lDocument.DocumentType = DocumentChoiceType.Base64
+        lDocument.DocumentType = DocumentChoiceType.fi2document_document
         lDocument.DocumentValue = data
         mDeliverableDocument = lDocument
         Return lDocument
@@ -183,7 +183,7 @@ Public Class DeliveryData
     ''' </summary>
     Public Function SetDocumentBase64File(ByVal filePath As String) As Document
         Dim lDocument As Document = New Document
-        lDocument.DocumentType = DocumentChoiceType.Base64
+        lDocument.DocumentType = DocumentChoiceType.fi2document_document
         lDocument.DocumentValue = Funktioner.FileToBase64(filePath)
         mDeliverableDocument = lDocument
         Return lDocument
