@@ -38,7 +38,7 @@ Public Class PropertymessageData
     Private mViewList As New List(Of View)
     Private mDataList As New DataList
 
-    <XmlArray("fi2viewlist"), XmlArrayItem("fi2view")> _
+    <XmlArray("fi2viewlist"), XmlArrayItem("fi2view", GetType(PropertyView006))> _
     Public Property ViewList() As List(Of View)
         Get
             Return mViewList
@@ -62,7 +62,6 @@ End Class
 ''' <summary>
 ''' A view: a tree of items, each naming an item of the DataList by its id.
 ''' </summary>
-<XmlInclude(GetType(PropertyView006))> _
 Public Class View
 
     Private mViewId As String

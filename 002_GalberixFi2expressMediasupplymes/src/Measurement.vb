@@ -88,6 +88,7 @@ End Class
 ''' </summary>
 <Galberix.Fi2express.Fi2SerializableAttribute("mediaconsumption")> _
 Public Class MediaConsumption
+    Inherits Galberix.Fi2express.Mediasupplymessage.MediaFigure
 
     Private mClasses As New Galberix.Fi2express.ClassCollection
     Public Property Classes() As Galberix.Fi2express.ClassCollection

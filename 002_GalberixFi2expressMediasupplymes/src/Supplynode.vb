@@ -89,7 +89,7 @@ Public Class SupplynodeCollection
     ''' Returns the node after appending it, so the caller fills in the node already held by the
     ''' collection.
     ''' </summary>
-    Public Function Add() As Supplynode
+    Public Overloads Function Add() As Supplynode
         Dim e As New Supplynode
         MyBase.Add(e)
         Return e

@@ -346,7 +346,15 @@ Module modSerialization
                             reader.MoveToContent()
                             mOptObjColl.Add(stringvalue)
                         Case Else
-                            mObj.readxml(reader)
+                            If mObj.GetType.GetMember("readxml", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).Length > 0 Then
+                                mObj.readxml(reader)
+                            Else
+                                ' Written by XmlSerializer inside the item element, as WriteOptionalCollection does.
+                                reader.ReadStartElement()
+                                mObj = New XmlSerializer(mObj.GetType).Deserialize(reader)
+                                reader.ReadEndElement()
+                                reader.MoveToContent()
+                            End If
                             mOptObjColl.Add(mObj)
                     End Select
             End Select
