@@ -6,4 +6,6 @@ Public Enum DocumentChoiceType
     fi2document_link
 
     fi2document_document
+
+    [enum]
 End Enum

@@ -5,7 +5,7 @@ Public Class ValueCollection
     ''' Only code is required; as in the Value constructor, a Scheme is created only when a scheme
     ''' argument is given.
     ''' </summary>
-    Public Function Add(ByVal code As String, Optional ByVal value As String = Nothing, _
+    Public Overloads Function Add(ByVal code As String, Optional ByVal value As String = Nothing, _
                         Optional ByVal schemeId As String = Nothing, _
                         Optional ByVal schemeName As String = Nothing, _
                         Optional ByVal schemeUrl As String = Nothing) As Value

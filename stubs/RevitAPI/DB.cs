@@ -174,7 +174,7 @@ namespace Autodesk.Revit.DB
             {
                 BuiltInParameter bip;
                 Enum.TryParse((string)Xml.Attribute("builtIn") ?? "INVALID", out bip);
-                return new InternalDefinition { Name = (string)Xml.Attribute("name"), BuiltInParameter = bip };
+                return new InternalDefinition { Name = (string)Xml.Attribute("name"), BuiltInParameter = bip, Xml = Xml };
             }
         }
 

@@ -4,6 +4,8 @@ using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI.Selection;
 using Autodesk.Revit.UI;
 using Galberix.Fi2express;
+using Document = Autodesk.Revit.DB.Document;
+using Element = Autodesk.Revit.DB.Element;
 
 namespace Pelrazo.Classes
 {

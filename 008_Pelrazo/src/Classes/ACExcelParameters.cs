@@ -1,5 +1,5 @@
 using Autodesk.Revit.DB;
-using Excel;
+using ExcelDataReader;
 using System.Collections.ObjectModel;
 using System.Data;
 using System.IO;
@@ -18,8 +18,19 @@ namespace Pelrazo.Classes
 
       FileStream fileStream = File.Open(pExcelPathFile, FileMode.Open, FileAccess.Read);
       IExcelDataReader excelReader = ExcelReaderFactory.CreateOpenXmlReader(fileStream);
-      excelReader.IsFirstRowAsColumnNames = true;
-      DataSet dataSet = excelReader.AsDataSet();
+      // The first row gives the column names (an empty one is named Column<index>).
+      DataSet dataSet = new DataSet();
+      DataTable sheet = dataSet.Tables.Add();
+      while (excelReader.Read())
+        if (sheet.Columns.Count == 0)
+          for (int c = 0; c < excelReader.FieldCount; c++)
+            sheet.Columns.Add(string.IsNullOrEmpty(excelReader.GetValue(c)?.ToString()) ? "Column" + c : excelReader.GetValue(c).ToString());
+        else
+        {
+          object[] values = new object[excelReader.FieldCount];
+          excelReader.GetValues(values);
+          sheet.Rows.Add(values);
+        }
       if (dataSet == null) return;
       DataTableCollection dataTableCollection = dataSet.Tables;
       if (dataTableCollection.Count == 0) return;

@@ -6,6 +6,7 @@ using System.Diagnostics;
 using System.Windows.Forms;
 using System.IO;
 using Galberix.Fi2express;
+using Process = System.Diagnostics.Process;
 using Galberix.Fi2express.Propertymessage;
 
 

@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Xml.Serialization;
 using System.Windows.Forms;
+using View = Autodesk.Revit.DB.View;
 using System.IO;
 using System.Reflection;
 using System.Security.Cryptography;

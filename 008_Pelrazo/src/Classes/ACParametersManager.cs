@@ -1,4 +1,7 @@
 using Galberix.Fi2express;
+using Document = Autodesk.Revit.DB.Document;
+using Area = Autodesk.Revit.DB.Area;
+using Element = Autodesk.Revit.DB.Element;
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -1,4 +1,5 @@
 using Galberix.Fi2express;
+using Document = Autodesk.Revit.DB.Document;
 using System;
 using System.Collections.Generic;
 using System.IO;
