@@ -2,8 +2,10 @@
 // add-in opens are real WinForms windows (under Xvfb here); when a modal one opens, this
 // prints what it shows and takes the user's answer from a line of input:
 //   - a folder browser: the path of the folder to pick (walked to through its tree, then OK);
-//   - any other window: the text of the button to click ("Yes", "OK", ...).
-// End of input closes the window as its close box does.
+//   - any other window: the text of the button to click ("Yes", "OK", ...), or
+//     "[x] text" to tick the check box, radio button or list item of that text, or
+//     "name=text" to type text into the box of that name (the window lists them).
+// A window takes answers until it closes. End of input closes the window as its close box does.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -33,16 +35,19 @@ namespace RevitHost
 
         private void OnIdle(object sender, EventArgs e)
         {
-            Form form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !_seen.Contains(f));
+            Form form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible);
             if (form == null)
             {
                 return;
             }
-            _seen.Add(form);
             TreeView tree = All(form).OfType<TreeView>().FirstOrDefault();
-            FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-            _log.WriteLine("[screen] window '" + form.Text + "'" + (text == null ? "" : ": " + text.GetValue(form)) +
-                " buttons: " + string.Join(", ", All(form).OfType<Button>().Select(b => b.Text)));
+            if (_seen.Add(form))
+            {
+                FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+                _log.WriteLine("[screen] window '" + form.Text + "'" + (text == null ? "" : ": " + text.GetValue(form)) +
+                    " buttons: " + string.Join(", ", All(form).OfType<Button>().Select(b => b.Text)));
+                Describe(form);
+            }
             string answer = _answers.ReadLine();
             if (answer == null)
             {
@@ -62,6 +67,14 @@ namespace RevitHost
                 }
                 tree.SelectedNode = node;
                 ((Button)form.AcceptButton).PerformClick();
+                return;
+            }
+            if (answer.StartsWith("[x] ") || answer.Contains("="))
+            {
+                if (!Fill(form, answer))
+                {
+                    _log.WriteLine("[screen] no such box or item");
+                }
                 return;
             }
             Button button = All(form).OfType<Button>().FirstOrDefault(b => b.Text.Replace("&", "") == answer.Trim());
@@ -100,6 +113,58 @@ namespace RevitHost
                 }
             }
             return null;
+        }
+
+        // what the user sees to fill in: boxes to tick, lists and text boxes
+        private void Describe(Form form)
+        {
+            foreach (Control c in All(form).Where(c => c.Visible))
+            {
+                if (c is CheckBox || c is RadioButton)
+                {
+                    _log.WriteLine("[screen]   [" + (((c as CheckBox)?.Checked ?? ((RadioButton)c).Checked) ? "x" : " ") + "] " + c.Text);
+                }
+                else if (c is ListBox)
+                {
+                    ListBox l = (ListBox)c;
+                    _log.WriteLine("[screen]   list " + c.Name + ": " + string.Join(", ", l.Items.Cast<object>().Select(l.GetItemText)));
+                }
+                else if ((c is TextBox && !((TextBox)c).ReadOnly) || c is ComboBox)
+                {
+                    _log.WriteLine("[screen]   " + c.Name + "=" + c.Text);
+                }
+            }
+        }
+
+        private static bool Fill(Form form, string answer)
+        {
+            if (answer.StartsWith("[x] "))
+            {
+                string label = answer.Substring(4).Trim();
+                foreach (Control c in All(form).Where(c => c.Visible && c.Enabled))
+                {
+                    if ((c is CheckBox || c is RadioButton) && c.Text.Replace("&", "") == label)
+                    {
+                        if (c is CheckBox) ((CheckBox)c).Checked = true; else ((RadioButton)c).Checked = true;
+                        return true;
+                    }
+                    ListBox l = c as ListBox;
+                    int i = l == null ? -1 : l.Items.Cast<object>().Select(l.GetItemText).ToList().IndexOf(label);
+                    if (i >= 0)
+                    {
+                        if (l is CheckedListBox) ((CheckedListBox)l).SetItemChecked(i, true); else l.SetSelected(i, true);
+                        return true;
+                    }
+                }
+                return false;
+            }
+            int eq = answer.IndexOf('=');
+            Control box = All(form).FirstOrDefault(c => c.Name == answer.Substring(0, eq).Trim() && (c is TextBox || c is ComboBox));
+            if (box != null)
+            {
+                box.Text = answer.Substring(eq + 1);
+            }
+            return box != null;
         }
 
         private static IEnumerable<Control> All(Control parent)

@@ -77,7 +77,8 @@ namespace Pelrazo.Classes
         private bool IsValidLicenseInfo(string guid, string ipAddress, string userId)
         {
             var isValid = "0";
-            string requestStr = @"http://www.license-server.example/fi2/scripts/validate_license.php?guid=" + guid + "&ip=" + ipAddress+ "&username=" + userId;
+            string server = ACSettings.Instance.LicenseServerAddress;
+            string requestStr = (server == "" ? @"http://www.license-server.example/fi2/scripts/validate_license.php" : server) + "?guid=" + guid + "&ip=" + ipAddress+ "&username=" + userId;
             try
             {
                 WebClient client = new WebClient();
@@ -99,7 +100,8 @@ namespace Pelrazo.Classes
                 using (WebClient client = new WebClient())
                 {
                     const string IP_ADDRESS_URL = @"http://icanhazip.com"; 
-                    userIPAddress = client.DownloadString(IP_ADDRESS_URL);
+                    string lookup = ACSettings.Instance.IpAddressLookupAddress;
+                    userIPAddress = client.DownloadString(lookup == "" ? IP_ADDRESS_URL : lookup);
                 }
             }
             catch

@@ -22,6 +22,11 @@ namespace Pelrazo.Classes
             get { return _PelrazoParametersXmlPathFile; }
             set { _PelrazoParametersXmlPathFile = value; }
         }
+
+        // Addresses of the licence server and of the client-address lookup; empty means the
+        // licence manager's own addresses.
+        public string LicenseServerAddress { get; set; } = "";
+        public string IpAddressLookupAddress { get; set; } = "";
         #endregion
 
         #region Constructors
@@ -49,6 +54,8 @@ namespace Pelrazo.Classes
         void InitializeSettings(ACSettings pSettings)
         {
             PelrazoParametersXmlPathFile = pSettings.PelrazoParametersXmlPathFile;
+            LicenseServerAddress = pSettings.LicenseServerAddress;
+            IpAddressLookupAddress = pSettings.IpAddressLookupAddress;
         }
         #endregion
 
