@@ -1,0 +1,101 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using Autodesk.Revit.DB;
+using Autodesk.Revit.DB.Architecture;
+using Autodesk.Revit.UI;
+using Pelrazo.Classes;
+using RevitHost;
+using RevitStandIn;
+using Xunit;
+
+namespace Pelrazo.Tests
+{
+    /// <summary>
+    /// The 008 jobs. Every command stops at the licence check (the licence server stand-in
+    /// refuses), so the jobs behind it run here through the classes and forms the commands call.
+    /// One class: the add-in keeps the open model in static state.
+    /// </summary>
+    public class PelrazoJobs
+    {
+        private static readonly string Data = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data");
+        private static int _licencePort;
+
+        // a fresh copy of the model, opened as the user opens it, and the add-in pointed at it
+        private static UIApplication Open(string name = "house.rvt")
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "pelrazo-tests", Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            string model = Path.Combine(dir, name);
+            File.Copy(Path.Combine(Data, name), model);
+            UIApplication ui = Host.OpenModel(model);
+            ACApplication.ExternalCommandData = Host.CommandData(ui);
+            return ui;
+        }
+
+        private static ACXmlParameters Parameters()
+        {
+            return ACHelper.DeserializeFromXmlForXmlParameters(Path.Combine(Data, "parameters.xml"));
+        }
+
+        private static void InTransaction(Document doc, Action action)
+        {
+            using (Transaction t = new Transaction(doc, "test"))
+            {
+                t.Start();
+                action();
+                t.Commit();
+            }
+        }
+
+        private static string Run<T>(UIApplication ui, string answers)
+        {
+            StringWriter log = new StringWriter();
+            string message;
+            Program.RunCommand(typeof(T), ui, new StringReader(answers), log, out message);
+            return log.ToString();
+        }
+
+        private static void StartLicenceServer()
+        {
+            if (_licencePort == 0)
+            {
+                _licencePort = 18765;
+                new Thread(() => LicenseServer.Program.Main(new[] { _licencePort.ToString() })) { IsBackground = true }.Start();
+                Thread.Sleep(500);
+            }
+            ACSettings.Instance.LicenseServerAddress = "http://localhost:" + _licencePort + "/validate_license.php";
+            ACSettings.Instance.IpAddressLookupAddress = "http://localhost:" + _licencePort + "/ip";
+        }
+
+        [Fact]
+        public void LicenceSettingsRefusesAGuid()
+        {
+            StartLicenceServer();
+            UIApplication ui = Open();
+
+            string log = Run<Pelrazo.Commands.ACCommandLicenseSettings>(ui, "txtLicenseInfo=6f1c2a3e-0000-4000-8000-000000000001\nSubmit\nOK\nClose\n");
+
+            Assert.Contains("not authorized", log);
+            Assert.False(new ACLicenseManager().IsValidApplicationLicense());
+            Assert.False(File.Exists(Path.Combine(ACHelper.GetDllPath(), "License_Fi2Xml.dat")));
+        }
+
+        [Fact]
+        public void CreateParametersAddsSharedParametersToTheirCategories()
+        {
+            UIApplication ui = Open();
+            Document doc = ui.ActiveUIDocument.Document;
+
+            InTransaction(doc, () => new ACParametersCreator().CreateParameters(Parameters().XmlParametersList, false));
+
+            Room room = (Room)doc.GetElement(new ElementId(21));
+            Assert.True(room.LookupParameter("Rum GUID").IsShared);
+            Assert.Equal(StorageType.Double, room.LookupParameter("Rum BRA").StorageType);
+            Assert.NotNull(doc.GetElement(new ElementId(31)).LookupParameter("Dörrtyp"));
+            Assert.NotNull(doc.ProjectInformation.LookupParameter("Fastighet"));
+            Assert.Null(doc.GetElement(new ElementId(11)).LookupParameter("Rum GUID"));
+        }
+    }
+}
