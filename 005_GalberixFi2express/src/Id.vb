@@ -34,7 +34,7 @@ Public Class IdCollection
     ''' Each call builds and appends a new Id, so repeating the same id string adds a separate
     ''' entry; nothing checks for duplicates.
     ''' </summary>
-    Public Function Add(ByVal id As String, Optional ByVal usage As String = Nothing, _
+    Public Overloads Function Add(ByVal id As String, Optional ByVal usage As String = Nothing, _
                         Optional ByVal owner As String = Nothing, Optional ByVal origin As String = Nothing) As Id
         Dim i As New Id(id, usage, owner, origin)
         MyBase.Add(i)

@@ -4,7 +4,7 @@
 # process is a copy of mono named Revit.exe in the folder given, with a `mono` beside it that
 # starts it (put the folder first on PATH and a test host runs as that process too).
 set -e
-m=$(readlink -f "$(command -v mono)")
+m=$(readlink -f "$(command -v mono-sgen || command -v mono)")
 cmp -s "$m" "$1/Revit.exe" || cp "$m" "$1/Revit.exe"
 printf '#!/bin/sh\nexec "$(dirname "$0")/Revit.exe" "$@"\n' > "$1/mono"
 chmod +x "$1/mono"

@@ -97,5 +97,67 @@ namespace Pelrazo.Tests
             Assert.NotNull(doc.ProjectInformation.LookupParameter("Fastighet"));
             Assert.Null(doc.GetElement(new ElementId(11)).LookupParameter("Rum GUID"));
         }
+
+        // Create Parameters, then Create GUIDs for every level (floor plan), room and the project
+        private static Document WithParametersAndGuids(UIApplication ui)
+        {
+            Document doc = ui.ActiveUIDocument.Document;
+            InTransaction(doc, () => new ACParametersCreator().CreateParameters(Parameters().XmlParametersList, false));
+            InTransaction(doc, () => new ACParametersUpdater().UpdateOrOverrideGUIDvalues(Parameters(), true, true, true, true, true));
+            return doc;
+        }
+
+        [Fact]
+        public void CreateGuidsWritesOneGuidPerRoomAndKeepsThem()
+        {
+            UIApplication ui = Open();
+            Document doc = WithParametersAndGuids(ui);
+            string first = doc.GetElement(new ElementId(21)).LookupParameter("Rum GUID").AsString();
+            string second = doc.GetElement(new ElementId(22)).LookupParameter("Rum GUID").AsString();
+
+            // creating again keeps the GUIDs there are; overriding makes new ones
+            InTransaction(doc, () => new ACParametersUpdater().UpdateOrOverrideGUIDvalues(Parameters(), true, false, false, false, true));
+            Assert.Equal(first, doc.GetElement(new ElementId(21)).LookupParameter("Rum GUID").AsString());
+            InTransaction(doc, () => new ACParametersUpdater().UpdateOrOverrideGUIDvalues(Parameters(), false, false, false, false, true));
+
+            Assert.True(Guid.TryParse(first, out _));
+            Assert.NotEqual(first, second);
+            Assert.NotEqual(first, doc.GetElement(new ElementId(21)).LookupParameter("Rum GUID").AsString());
+            Assert.False(string.IsNullOrEmpty(doc.ProjectInformation.LookupParameter("Fastighet GUID").AsString()));
+        }
+
+        [Fact]
+        public void ExportWritesTheRoomsOfTheChosenLevelsAsAFi2PropertyMessage()
+        {
+            UIApplication ui = Open();
+            Document doc = WithParametersAndGuids(ui);
+            InTransaction(doc, () => doc.ProjectInformation.LookupParameter("Fastighet").Set("Villa"));
+
+            using (new ScreenUser(new StringReader("OK\n"), new StringWriter()))
+            {
+                new ACExporter(ACHelper.GetAllLevels()).Export(Parameters(), true);
+            }
+
+            string file = Path.ChangeExtension(doc.PathName, null) + "_Fi2XmlRevit.xml";
+            var message = Galberix.Fi2express.Propertymessage.Propertymessage.Load(file);
+            var data = message.Messagedata.DataList;
+            Assert.Equal("Villa", data.Properties[0].Names[0].Text);
+            Assert.Equal(new[] { 21, 22 }.Select(id => doc.GetElement(new ElementId(id)).LookupParameter("Rum GUID").AsString()),
+                data.Spaces.Select(sp => sp.GuidAttribute));
+            Assert.Equal("006", message.Messagedata.ViewList[0].ViewId);
+            Assert.Equal(2, message.Messagedata.ViewList[0].ViewItems[0].ViewItems[0].ViewItems[0].ViewItems.Count);
+        }
+
+        [Fact]
+        public void ToolboxVersionAndTestRunWithoutTheLicence()
+        {
+            UIApplication ui = Open();
+
+            Assert.Contains("Pelrazo Toolbox Version: " + ACHelper.Version, Run<Pelrazo.Commands.ACCommandToolboxVersion>(ui, "OK\n"));
+            Assert.Contains("Result: Succeeded", Run<Pelrazo.Commands.ACCommandSelectObjectTest>(ui, ""));
+            Room room = (Room)ui.ActiveUIDocument.Document.GetElement(new ElementId(21));
+            Assert.True(new Pelrazo.Commands.ACCommandSelectObjectTest().IsValidRoom(room));
+            Assert.Equal(4.8 * 5.8, room.Area * 0.3048 * 0.3048, 6);
+        }
     }
 }
