@@ -159,5 +159,103 @@ namespace Pelrazo.Tests
             Assert.True(new Pelrazo.Commands.ACCommandSelectObjectTest().IsValidRoom(room));
             Assert.Equal(4.8 * 5.8, room.Area * 0.3048 * 0.3048, 6);
         }
+
+        private static Element E(Document doc, int id)
+        {
+            return doc.GetElement(new ElementId(id));
+        }
+
+        [Fact]
+        public void EveryCommandStopsAtTheLicenceCheck()
+        {
+            StartLicenceServer();
+            UIApplication ui = Open();
+            foreach (Type command in new[] { typeof(Pelrazo.Commands.ACCommandExportFi2XML), typeof(Pelrazo.Commands.ACCommandImportFi2XML),
+                typeof(Pelrazo.Commands.ACCommandCreateParams), typeof(Pelrazo.Commands.ACCommandCreateGUIDs),
+                typeof(Pelrazo.Commands.ACCommandOpenInputPath), typeof(Pelrazo.Commands.ACCommandSetObjectAttributes),
+                typeof(Pelrazo.Commands.ACCommandImportAttributesFromExcel), typeof(Pelrazo.Commands.ACCommandHelp) })
+            {
+                StringWriter log = new StringWriter();
+                string message;
+                Program.RunCommand(command, ui, new StringReader("OK\nClose\n"), log, out message);
+                Assert.Contains("not authorized", log.ToString());
+                Assert.Contains("License Settings", log.ToString());
+            }
+            Assert.Null(E(ui.ActiveUIDocument.Document, 21).LookupParameter("Rum GUID"));
+        }
+
+        [Fact]
+        public void SetObjectAttributesSetsTheClassCodeOnTheSelectedRoomsOnly()
+        {
+            UIApplication ui = Open();
+            Document doc = ui.ActiveUIDocument.Document;
+            var classParameters = ACHelper.GetRoomsWithClassListParameters(Parameters(), "http://www.example.invalid/classlist/rumstyp.xml");
+            var update = classParameters.Select(p => { var u = p.CloneAsACParameterToUpdate(); u.Value = "01.20"; return u; }).ToList();
+            Room selected = (Room)E(doc, 22);
+
+            InTransaction(doc, () =>
+            {
+                new ACParametersCreator().CreateRoomsParameters(classParameters);
+                new ACParametersUpdater().UpdateParamters(update, new System.Collections.Generic.List<Room> { selected });
+            });
+
+            Assert.Equal("01.20", selected.LookupParameter("Rumstyp").AsString());
+            Assert.Null(E(doc, 21).LookupParameter("Rumstyp").AsString());
+        }
+
+        [Fact]
+        public void ImportFromExcelSetsEachRowOnTheRoomItNames()
+        {
+            UIApplication ui = Open();
+            Document doc = ui.ActiveUIDocument.Document;
+            InTransaction(doc, () => new ACParametersCreator().CreateParameters(Parameters().XmlParametersList, false));
+            InTransaction(doc, () => { E(doc, 21).LookupParameter("Rum GUID").Set("g-101"); E(doc, 22).LookupParameter("Rum GUID").Set("g-102"); });
+            ACExcelParameters excel = new ACExcelParameters();
+            excel.ReadExcel(Path.Combine(Data, "rooms.xlsx"));
+            ACXmlParameter where = Parameters().XmlParametersList.Single(p => p.Title == "Rum GUID");
+            ACXmlParameter bra = Parameters().XmlParametersList.Single(p => p.Title == "Rum BRA");
+            ACRowsParametersToUpdate rows = new ACRowsParametersToUpdate();
+            foreach (ACExcelRowParameters row in excel)
+            {
+                ACRowParametersToUpdate r = new ACRowParametersToUpdate { WhereParameterToUpdate = where.CloneAsACParameterToUpdate() };
+                r.WhereParameterToUpdate.Value = row.Single(p => p.ParameterName == "GUID").ParameterValue;
+                ACParameterToUpdate value = bra.CloneAsACParameterToUpdate();
+                value.Value = row.Single(p => p.ParameterName == "BRA").ParameterValue;
+                r.Add(value);
+                rows.Add(r);
+            }
+            ACParametersUpdaterRowWise updater = new ACParametersUpdaterRowWise();
+
+            InTransaction(doc, () => updater.UpdateParamters(rows));
+
+            Assert.Equal(3, excel.Count);
+            Assert.Equal(2, updater.ParametersUpdatedCount);
+            Assert.Equal(12.5, E(doc, 21).LookupParameter("Rum BRA").AsDouble() / 1.0.SquareMeterToSquareFoot(), 6);
+            Assert.Equal(20, E(doc, 22).LookupParameter("Rum BRA").AsDouble() / 1.0.SquareMeterToSquareFoot(), 6);
+        }
+
+        [Fact]
+        public void ImportFi2XmlChecksThePlanAndLogsTheRoomsMissingInTheModel()
+        {
+            UIApplication ui = Open();
+            string dir = Path.GetDirectoryName(ui.ActiveUIDocument.Document.PathName);
+            string plans = Path.Combine(dir, "plans.xml");
+            File.Copy(Path.Combine(Data, "plans.xml"), plans);
+            StringWriter screen = new StringWriter();
+
+            // at the end the importer opens its log with the system's viewer, which this machine lacks
+            Record.Exception(() =>
+            {
+                using (new ScreenUser(new StringReader("OK\n"), screen))
+                {
+                    new ACImporter().ImportData(plans);
+                }
+            });
+
+            Assert.Contains("Parameters have been added.", screen.ToString());
+            string log = File.ReadAllText(Path.Combine(dir, "plans_Fi2Xml Import LogFile.log"));
+            Assert.Contains("Room '999' does not exist in current model!", log);
+            Assert.DoesNotContain("All data imported successfully.", log);
+        }
     }
 }

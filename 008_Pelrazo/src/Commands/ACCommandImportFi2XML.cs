@@ -26,6 +26,13 @@ namespace Pelrazo.Commands
                 if (!wACLicManager.IsValidApplicationLicense_ElseShowMessageShowSettings()) return Autodesk.Revit.UI.Result.Succeeded;
 
                 #endregion Issue TimeLimited expired version
+
+                System.Windows.Forms.OpenFileDialog openFileDialog = new System.Windows.Forms.OpenFileDialog();
+                openFileDialog.Title = "Select an xml file to import";
+                openFileDialog.Filter = "xml files | *.xml";
+                if (openFileDialog.ShowDialog() != System.Windows.Forms.DialogResult.OK) return Autodesk.Revit.UI.Result.Cancelled;
+
+                new ACImporter().ImportData(openFileDialog.FileName);
             }
             catch (Exception ex)
             {
