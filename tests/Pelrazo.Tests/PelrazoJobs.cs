@@ -103,8 +103,20 @@ namespace Pelrazo.Tests
         {
             Document doc = ui.ActiveUIDocument.Document;
             InTransaction(doc, () => new ACParametersCreator().CreateParameters(Parameters().XmlParametersList, false));
-            InTransaction(doc, () => new ACParametersUpdater().UpdateOrOverrideGUIDvalues(Parameters(), true, true, true, true, true));
+            ACSettings.Instance.PelrazoParametersXmlPathFile = Path.Combine(Data, "parameters.xml");
+            Show(new Pelrazo.Forms.FrmCreateGUIDs(), "[x] Property\n[x] Building\n[x] Floors\n[x] Rooms\nCreate GUIDs\nOK\n");
             return doc;
+        }
+
+        // the user in front of a window of the add-in, answering line by line
+        private static string Show(System.Windows.Forms.Form form, string answers)
+        {
+            StringWriter log = new StringWriter();
+            using (new ScreenUser(new StringReader(answers), log))
+            {
+                form.ShowDialog();
+            }
+            return log.ToString();
         }
 
         [Fact]
@@ -133,14 +145,12 @@ namespace Pelrazo.Tests
             Document doc = WithParametersAndGuids(ui);
             InTransaction(doc, () => doc.ProjectInformation.LookupParameter("Fastighet").Set("Villa"));
 
-            using (new ScreenUser(new StringReader("OK\n"), new StringWriter()))
-            {
-                new ACExporter(ACHelper.GetAllLevels()).Export(Parameters(), true);
-            }
+            string screen = Show(new Pelrazo.Forms.FrmExport(), "Export\nOK\n[x] Plan 1\n[x] Only export rooms with GUID\nExport\nOK\n");
 
             string file = Path.ChangeExtension(doc.PathName, null) + "_Fi2XmlRevit.xml";
             var message = Galberix.Fi2express.Propertymessage.Propertymessage.Load(file);
             var data = message.Messagedata.DataList;
+            Assert.Contains("Please select atleast one level!", screen);
             Assert.Equal("Villa", data.Properties[0].Names[0].Text);
             Assert.Equal(new[] { 21, 22 }.Select(id => doc.GetElement(new ElementId(id)).LookupParameter("Rum GUID").AsString()),
                 data.Spaces.Select(sp => sp.GuidAttribute));
