@@ -53,6 +53,8 @@ namespace Pelrazo
                 Application = UIApplication.Application;
                 UIDocument = UIApplication.ActiveUIDocument;
                 Document = UIDocument.Document;                
+                // 008's classes that 010 uses (ACVersionHandler, ACSharedParametersManager) read their own
+                Pelrazo.Classes.ACApplication.ExternalCommandData = value;
             }
         }
     }

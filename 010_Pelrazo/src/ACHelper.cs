@@ -618,7 +618,7 @@ namespace Pelrazo
                             {
                                 if (areaParameter.HasValue)
                                 {
-                                    areaParameter.Set(0);
+                                    areaParameter.Set(0.0);
                                 }
                             }
                         }

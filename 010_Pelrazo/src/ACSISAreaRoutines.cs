@@ -764,7 +764,8 @@ namespace Pelrazo
             }
             string areaTypeString = ACHelper.GetAreaTypeString(ACHelper.CurrentCommand);
             NameValueCollection nameValueCollection = new NameValueCollection();
-            nameValueCollection.Add(ACHelper.kAreaType, areaTypeString + pViewPlan.Name);
+            nameValueCollection.Add(ACHelper.kAreaType, areaTypeString);
+            nameValueCollection.Add(ACHelper.kViewPlan, pViewPlan.Name);
             ACHelper.StoreDataInElement(curve, nameValueCollection);
             return curve;
         }

@@ -82,6 +82,7 @@ namespace Autodesk.Revit.DB
             App = app;
             _path = Path.GetFullPath(path);
             Model = XDocument.Load(_path);
+            Autodesk.Revit.DB.ExtensibleStorage.Schema.Load(Model.Root);
         }
 
         internal XElement Root { get { return Model.Root; } }
