@@ -178,10 +178,22 @@ namespace Autodesk.Revit.DB
             return Wrap(x);
         }
 
+        // puts the model back; the element objects of elements that are still there stay valid
         internal void Restore(XElement snapshot)
         {
             Model.Root.ReplaceWith(snapshot);
-            _cache.Clear();
+            foreach (KeyValuePair<int, Element> kv in _cache.ToList())
+            {
+                XElement x = FindXml(kv.Key);
+                if (x == null)
+                {
+                    _cache.Remove(kv.Key);
+                }
+                else
+                {
+                    kv.Value.Bind(this, x);
+                }
+            }
         }
 
         internal void WriteFile(string path)
