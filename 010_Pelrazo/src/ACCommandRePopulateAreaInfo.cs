@@ -50,6 +50,9 @@ namespace Pelrazo
             }
 
             ACHelper.CurrentCommand = ACHelper.GetCommandFromAreaType(areaType);
+            // the parameter xml the area commands load, as FrmProgressBar does, when none is loaded yet
+            ACHelper.Settings = ACSettings.Instance;
+            if (ACHelper.XmlParameters == null) ACHelper.XmlParameters = ACHelper.DeserializeFromXml(ACHelper.Settings.PelrazoParametersXmlPathFile);
             using (Transaction transaction = new Transaction(ACApplication.Document, "Re populate areas"))
             {
                 transaction.Start();
