@@ -248,7 +248,7 @@ Public Class QuantityCollection
     ''' Uses the same Double-to-Decimal conversion as the Quantity constructor. The new item is
     ''' appended and then returned, so the caller can set Classes or Values on it.
     ''' </summary>
-    Public Function Add(ByVal quantity As Double) As Quantity
+    Public Overloads Function Add(ByVal quantity As Double) As Quantity
         Dim q As New Quantity(quantity)
         MyBase.Add(q)
         Return q
@@ -257,7 +257,7 @@ Public Class QuantityCollection
     ''' <summary>
     ''' The unit is passed through unchanged.
     ''' </summary>
-    Public Function Add(ByVal quantity As Double, ByVal unit As String) As Quantity
+    Public Overloads Function Add(ByVal quantity As Double, ByVal unit As String) As Quantity
         Dim q As New Quantity(quantity, unit)
         MyBase.Add(q)
         Return q

@@ -19,8 +19,6 @@ Public MustInherit Class ObjectBase
         Dim elementName As String
         Dim ao As Fi2AttributeAttribute
         Dim s As String
-        ' This base name is lower-cased here but not in WriteXml, so for a type without
-        ' Fi2Serializable the element names read and written can differ in case.
         If attrs.Length > 0 Then
             s = DirectCast(attrs(0), Fi2SerializableAttribute).Name
         Else
@@ -262,7 +260,7 @@ Public MustInherit Class ObjectBase
         If attrs.Length > 0 Then
             s = DirectCast(attrs(0), Fi2SerializableAttribute).Name
         Else
-            s = Me.GetType.Name
+            s = Me.GetType.Name.ToLower()
         End If
         Dim slist As SortedList
         slist = SkapaSorteradAttributlista(Me.GetType)

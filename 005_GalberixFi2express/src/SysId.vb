@@ -27,7 +27,7 @@ Public Class SysIdCollection
     ''' <summary>
     ''' Each call appends a new SysId; the same id string may appear several times.
     ''' </summary>
-    Public Function Add(ByVal id As String, Optional ByVal usage As String = Nothing, _
+    Public Overloads Function Add(ByVal id As String, Optional ByVal usage As String = Nothing, _
                          Optional ByVal owner As String = Nothing, Optional ByVal origin As String = Nothing) As SysId
         Dim i As New SysId(id, usage, owner, origin)
         MyBase.Add(i)

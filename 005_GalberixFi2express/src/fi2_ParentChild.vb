@@ -118,7 +118,7 @@ Public Class ParentObjectCollection
     ''' <summary>
     ''' Returns the new object so callers can add classes or further ids.
     ''' </summary>
-    Public Function Add(ByVal itemType As String, ByVal id As String) As ParentObject
+    Public Overloads Function Add(ByVal itemType As String, ByVal id As String) As ParentObject
         Dim mBase As New ParentObject(itemType, id)
         MyBase.Add(mBase)
         Return mBase
@@ -232,7 +232,7 @@ Public Class ChildObjectCollection
     ''' <summary>
     ''' Returns the new object so callers can add classes or further ids.
     ''' </summary>
-    Public Function Add(ByVal itemType As String, ByVal id As String) As ChildObject
+    Public Overloads Function Add(ByVal itemType As String, ByVal id As String) As ChildObject
         Dim mItem As New Galberix.Fi2express.ChildObject(itemType, id)
         MyBase.Add(mItem)
         Return mItem

@@ -206,7 +206,7 @@ Public Class ComplexValueCollection
     ''' Builds the item through the ComplexValue constructor, so it starts on the single-value
     ''' choice.
     ''' </summary>
-    Public Function Add(ByVal code As String, Optional ByVal value As String = Nothing, _
+    Public Overloads Function Add(ByVal code As String, Optional ByVal value As String = Nothing, _
                             Optional ByVal schemeId As String = Nothing, _
                             Optional ByVal schemeName As String = Nothing, _
                             Optional ByVal schemeUrl As String = Nothing) As ComplexValue

@@ -34,6 +34,15 @@ Public Class MessageTests
             Assert.Equal("BRA", list.Spaces(0).Areas(0).Title)
             Assert.Equal(12.5, list.Spaces(0).Areas(0).Value.Value)
             Assert.Equal("m2", list.Spaces(0).Areas(0).Value.Unit)
+            Dim prop = list.Properties(0)
+            Assert.Equal("S-10", prop.SysIds.Single().Id)
+            Assert.Equal("fastighet", prop.SysIds(0).Usage)
+            Assert.Equal({"TAXV", "1200000"}, {prop.Values.Single().Code, prop.Values(0).Value.Content})
+            Assert.Equal("Klinker", list.Spaces(0).Values.Single().Value.Content)
+            Assert.Equal("space", prop.ChildObjects.Single().ItemType)
+            Assert.Equal("11", prop.ChildObjects(0).Ids(0).Id)
+            Assert.Equal("prop", list.Spaces(0).ParentObjects.Single().ItemType)
+            Assert.Equal("10", list.Spaces(0).ParentObjects(0).Ids(0).Id)
         Next
     End Sub
 
@@ -42,7 +51,10 @@ Public Class MessageTests
         Dim msg As New Mediasupplymessage()
         Dim node = msg.Messagedata.Supplynodes.Add()
         node.NodeIdentities.Add("N-7")
-        node.MediaFigures.Add(New Measurement())
+        Dim meas As New Measurement()
+        meas.Quantities.Add(3.5, "m3")
+        meas.Quantities.Add(2)
+        node.MediaFigures.Add(meas)
         node.MediaFigures.Add(New MediaConsumption())
         msg.Messagedata.Supplynodes.Add().NodeIdentities.Add("N-8")
         Dim file = TempFile("media.xml")
@@ -52,7 +64,9 @@ Public Class MessageTests
 
         Assert.Equal(2, back.Messagedata.Supplynodes.Count)
         Assert.Equal("N-7", back.Messagedata.Supplynodes(0).NodeIdentities(0).ToString())
-        Assert.IsType(Of Measurement)(back.Messagedata.Supplynodes(0).MediaFigures(0))
+        Dim quantities = Assert.IsType(Of Measurement)(back.Messagedata.Supplynodes(0).MediaFigures(0)).Quantities
+        Assert.Equal({3.5, 2.0}, quantities.Select(Function(q) q.a.Value))
+        Assert.Equal("m3", quantities(0).a.Unit)
         Assert.IsType(Of MediaConsumption)(back.Messagedata.Supplynodes(0).MediaFigures(1))
         Assert.Equal("N-8", back.Messagedata.Supplynodes(1).NodeIdentities(0).ToString())
     End Sub
