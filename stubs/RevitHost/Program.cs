@@ -32,6 +32,11 @@ namespace RevitHost
                 Environment.SetEnvironmentVariable("USERPROFILE", Environment.GetFolderPath(Environment.SpecialFolder.UserProfile));
             }
             Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("USERPROFILE"), "Documents"));
+            if (Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH") == null)
+            {
+                // the host machine's registry (with .NET Framework 4's key), made by host-process.sh beside Revit.exe
+                Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "registry"));
+            }
             string addinPath = Path.GetFullPath(args[0]);
             string addinDir = Path.GetDirectoryName(addinPath);
             AppDomain.CurrentDomain.AssemblyResolve += (s, e) =>

@@ -2,7 +2,8 @@
 // add-in opens are real WinForms windows (under Xvfb here); when a modal one opens, this
 // prints what it shows and takes the user's answer from a line of input:
 //   - a folder browser: the path of the folder to pick (walked to through its tree, then OK);
-//   - any other window: the text of the button to click ("Yes", "OK", ...), or
+//   - a file dialog: the path of the file (typed into its file name box, then Open);
+//   - any other window: the text (or, where texts repeat, the name) of the button to click, or
 //     "[x] text" to tick the check box, radio button or list item of that text, or
 //     "name=text" to type text into the box of that name (the window lists them).
 // A window takes answers until it closes. End of input closes the window as its close box does.
@@ -40,12 +41,20 @@ namespace RevitHost
             {
                 return;
             }
+            object dialog = form.GetType().GetField("owner", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(form);
+            FileDialog files = dialog as FileDialog;
+            if (dialog == null && new System.Diagnostics.StackTrace().GetFrames().Any(f => f.GetMethod()?.DeclaringType == typeof(CommonDialog)))
+            {
+                // a dialog was answered and is closing: the add-in has not had its answer yet
+                return;
+            }
             TreeView tree = All(form).OfType<TreeView>().FirstOrDefault();
             if (_seen.Add(form))
             {
                 FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
                 _log.WriteLine("[screen] window '" + form.Text + "'" + (text == null ? "" : ": " + text.GetValue(form)) +
-                    " buttons: " + string.Join(", ", All(form).OfType<Button>().Select(b => b.Text)));
+                    " buttons: " + string.Join(", ", All(form).OfType<Button>().Select(b => b.Text +
+                        (All(form).OfType<Button>().Count(o => o.Text == b.Text) > 1 ? " (" + b.Name + ")" : ""))));
                 Describe(form);
             }
             string answer = _answers.ReadLine();
@@ -69,6 +78,12 @@ namespace RevitHost
                 ((Button)form.AcceptButton).PerformClick();
                 return;
             }
+            if (files != null)
+            {
+                ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(files)).Text = answer.Trim();
+                ((Button)form.AcceptButton).PerformClick();
+                return;
+            }
             if (answer.StartsWith("[x] ") || answer.Contains("="))
             {
                 if (!Fill(form, answer))
@@ -77,7 +92,7 @@ namespace RevitHost
                 }
                 return;
             }
-            Button button = All(form).OfType<Button>().FirstOrDefault(b => b.Text.Replace("&", "") == answer.Trim());
+            Button button = All(form).OfType<Button>().FirstOrDefault(b => b.Text.Replace("&", "") == answer.Trim() || b.Name == answer.Trim());
             if (button == null)
             {
                 _log.WriteLine("[screen] no such button; the user closes the window");
@@ -131,7 +146,7 @@ namespace RevitHost
                 }
                 else if ((c is TextBox && !((TextBox)c).ReadOnly) || c is ComboBox)
                 {
-                    _log.WriteLine("[screen]   " + c.Name + "=" + c.Text);
+                    _log.WriteLine("[screen]   " + NameOf(c) + "=" + c.Text);
                 }
             }
         }
@@ -159,12 +174,18 @@ namespace RevitHost
                 return false;
             }
             int eq = answer.IndexOf('=');
-            Control box = All(form).FirstOrDefault(c => c.Name == answer.Substring(0, eq).Trim() && (c is TextBox || c is ComboBox));
+            Control box = All(form).FirstOrDefault(c => NameOf(c) == answer.Substring(0, eq).Trim() && (c is TextBox || c is ComboBox));
             if (box != null)
             {
                 box.Text = answer.Substring(eq + 1);
             }
             return box != null;
+        }
+
+        // a box the window made without a name goes by its tag
+        private static string NameOf(Control c)
+        {
+            return c.Name != "" ? c.Name : Convert.ToString(c.Tag);
         }
 
         private static IEnumerable<Control> All(Control parent)

@@ -220,34 +220,23 @@ namespace Pelrazo.Tests
             Document doc = ui.ActiveUIDocument.Document;
             InTransaction(doc, () => new ACParametersCreator().CreateParameters(Parameters().XmlParametersList, false));
             InTransaction(doc, () => { E(doc, 21).LookupParameter("Rum GUID").Set("g-101"); E(doc, 22).LookupParameter("Rum GUID").Set("g-102"); });
-            ACExcelParameters excel = new ACExcelParameters();
-            excel.ReadExcel(Path.Combine(Data, "rooms.xlsx"));
-            ACXmlParameter where = Parameters().XmlParametersList.Single(p => p.Title == "Rum GUID");
-            ACXmlParameter bra = Parameters().XmlParametersList.Single(p => p.Title == "Rum BRA");
-            ACRowsParametersToUpdate rows = new ACRowsParametersToUpdate();
-            foreach (ACExcelRowParameters row in excel)
-            {
-                ACRowParametersToUpdate r = new ACRowParametersToUpdate { WhereParameterToUpdate = where.CloneAsACParameterToUpdate() };
-                r.WhereParameterToUpdate.Value = row.Single(p => p.ParameterName == "GUID").ParameterValue;
-                ACParameterToUpdate value = bra.CloneAsACParameterToUpdate();
-                value.Value = row.Single(p => p.ParameterName == "BRA").ParameterValue;
-                r.Add(value);
-                rows.Add(r);
-            }
-            ACParametersUpdaterRowWise updater = new ACParametersUpdaterRowWise();
+            ACSettings.Instance.PelrazoParametersXmlPathFile = Path.Combine(Data, "parameters.xml");
 
-            InTransaction(doc, () => updater.UpdateParamters(rows));
+            // Browse Excel reads the host machine's registry; rooms.xlsx has a third row whose GUID no room holds
+            string screen = Show(new Pelrazo.Forms.FrmImportXLParamVals(), "btnBrowseExcel\n" + Path.Combine(Data, "rooms.xlsx") +
+                "\ncmbWhereXmlParams=Rum GUID\ncmbWhereExcelParams=GUID\nXml1=Rum BRA\nExcel1=BRA\nImport Data\nOK\n");
 
-            Assert.Equal(3, excel.Count);
-            Assert.Equal(2, updater.ParametersUpdatedCount);
+            Assert.Contains("2 parameter(s) have been updated", screen);
             Assert.Equal(12.5, E(doc, 21).LookupParameter("Rum BRA").AsDouble() / 1.0.SquareMeterToSquareFoot(), 6);
             Assert.Equal(20, E(doc, 22).LookupParameter("Rum BRA").AsDouble() / 1.0.SquareMeterToSquareFoot(), 6);
         }
 
         [Fact]
-        public void ImportFi2XmlChecksThePlanAndLogsTheRoomsMissingInTheModel()
+        public void ImportFi2XmlWritesThePlanValuesAndLogsTheRoomsMissingInTheModel()
         {
             UIApplication ui = Open();
+            Document doc = ui.ActiveUIDocument.Document;
+            new ACParametersManager(ui.ActiveUIDocument).AddParametersToRooms(new System.Collections.Generic.List<ACParameterInfo> { new ACParameterInfo { ParameterName = "Rum_GUID" } });
             string dir = Path.GetDirectoryName(ui.ActiveUIDocument.Document.PathName);
             string plans = Path.Combine(dir, "plans.xml");
             File.Copy(Path.Combine(Data, "plans.xml"), plans);
@@ -263,6 +252,10 @@ namespace Pelrazo.Tests
             });
 
             Assert.Contains("Parameters have been added.", screen.ToString());
+            Assert.Equal("Villan 1:1", doc.ProjectInformation.LookupParameter("Fastighetsbeteckning").AsString());
+            Assert.Equal("Plan 1", doc.ProjectInformation.LookupParameter("Planbeskrivning").AsString());
+            Assert.Equal("r-101", E(doc, 21).LookupParameter("Rum_GUID").AsString());
+            Assert.Null(E(doc, 22).LookupParameter("Rum_GUID").AsString());
             string log = File.ReadAllText(Path.Combine(dir, "plans_Fi2Xml Import LogFile.log"));
             Assert.Contains("Room '999' does not exist in current model!", log);
             Assert.DoesNotContain("All data imported successfully.", log);

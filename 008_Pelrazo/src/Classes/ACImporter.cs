@@ -5,6 +5,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Xml.Serialization;
 
 namespace Pelrazo.Classes
 {
@@ -73,7 +74,7 @@ namespace Pelrazo.Classes
                         lIsAllRoomsExist = false;
                         continue;
                     }
-                    var lParams = new List<ACParameterInfo>();
+                    var lParams = FillAndGetParametersValuesFromXmlPlan(lXmlPlan);
                     lParamManager.UpdateParametersValuesToRoomInModel(lRoom, lParams, lTransaction);
                 }
 
@@ -87,6 +88,11 @@ namespace Pelrazo.Classes
         private List<ACParameterInfo> FillAndGetParametersValuesFromXmlPlan(ACXmlPlan pXmlPlan)
         {
             var lParameters = new List<ACParameterInfo>();
+            foreach (var lProperty in typeof(ACXmlPlan).GetProperties())
+            {
+                var lElement = (XmlElementAttribute)Attribute.GetCustomAttribute(lProperty, typeof(XmlElementAttribute));
+                lParameters.Add(new ACParameterInfo() { ParameterName = lElement.ElementName, ParameterValue = (string)lProperty.GetValue(pXmlPlan) });
+            }
             return lParameters;
         }
 
