@@ -53,7 +53,8 @@ namespace Pelrazo.Tests
         {
             StringWriter log = new StringWriter();
             string message;
-            Program.RunCommand(typeof(T), ui, new StringReader(answers), log, out message);
+            Host.Input = new StringReader(answers); // picks and windows answer from the same lines
+            Program.RunCommand(typeof(T), ui, Host.Input, log, out message);
             return log.ToString();
         }
 
@@ -164,9 +165,11 @@ namespace Pelrazo.Tests
             UIApplication ui = Open();
 
             Assert.Contains("Pelrazo Toolbox Version: " + ACHelper.Version, Run<Pelrazo.Commands.ACCommandToolboxVersion>(ui, "OK\n"));
+            // Test: the user picks a room (21), then a door (31), then presses Esc
+            Assert.Contains("The selected room is valid.", Run<Pelrazo.Commands.ACCommandSelectObjectTest>(ui, "21\nOK\n"));
+            Assert.Contains("The selected element is not a valid room.", Run<Pelrazo.Commands.ACCommandSelectObjectTest>(ui, "31\nOK\n"));
             Assert.Contains("Result: Succeeded", Run<Pelrazo.Commands.ACCommandSelectObjectTest>(ui, ""));
             Room room = (Room)ui.ActiveUIDocument.Document.GetElement(new ElementId(21));
-            Assert.True(new Pelrazo.Commands.ACCommandSelectObjectTest().IsValidRoom(room));
             Assert.Equal(4.8 * 5.8, room.Area * 0.3048 * 0.3048, 6);
         }
 

@@ -29,6 +29,7 @@ namespace Pelrazo.Commands
 
                 #endregion Issue TimeLimited expired version
                 
+                System.Diagnostics.Process.Start("http://help.example/revit_help");
             }
             catch (Exception ex)
             {

@@ -45,7 +45,9 @@ namespace Pelrazo.Commands
 
         private void Test()
         {
-            
+            Reference lReference = ACApplication.UIDocument.Selection.PickObject(ObjectType.Element, "Please select a room");
+            Room lRoom = ACApplication.Document.GetElement(lReference) as Room;
+            ACHelper.ShowMessageInformation(IsValidRoom(lRoom) ? "The selected room is valid." : "The selected element is not a valid room.");
         }
 
         #region IsValidRoom
