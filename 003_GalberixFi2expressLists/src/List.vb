@@ -34,9 +34,9 @@ Public Class List
 
     Public Shared Function CodeExistsInList(ByVal code As String, ByVal listId As String, Optional ByVal stringComparison As StringComparison = System.StringComparison.OrdinalIgnoreCase) As Boolean
 
-        ' The single-string Load treats listId as an absolute URI or file path, not a bare id, and
-        ' this result is not cached.
-        Dim l As List = List.Load(listId)
+        ' The list is loaded by id from the default value-list folder, and this result is not
+        ' cached.
+        Dim l As List = List.Load(listId, ListType.Valuelist)
         Dim found As Boolean = False
 
         ' Only the item tree is searched, not Validationlist.Value; an empty tree gives False.
@@ -175,8 +175,6 @@ Public Class List
         ' Serializing to memory first lets the result be reloaded into an XmlDocument, which can
         ' then take the processing instruction and attribute the serializer itself does not write.
         Dim s As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(List))
-        Dim f As System.IO.FileStream = New System.IO.FileStream(filename, IO.FileMode.Create)
-
         Dim ms As New System.IO.MemoryStream
         s.Serialize(ms, Me)
         ms.Position = 0
@@ -205,11 +203,14 @@ Public Class List
 
         Dim sb As New System.Text.StringBuilder
 
-        Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(f, xws)
+        Using f As System.IO.FileStream = New System.IO.FileStream(filename, IO.FileMode.Create)
+            Using xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(f, xws)
 
-        xmlDoc.Save(xw)
+                xmlDoc.Save(xw)
 
-        f.Close()
+            End Using
+            f.Close()
+        End Using
 
         Return True
 
@@ -299,13 +300,15 @@ Public Class List
     Public Shared Function Load(ByVal listUri As Uri) As List
 
         Dim s As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(List))
-        Dim fr As New System.Xml.XmlTextReader(listUri.AbsoluteUri)
-        fr.DtdProcessing = DtdProcessing.Ignore
-        ' Elements the classes do not map are passed over; a duplicate key within one keyed
-        ' collection makes deserialization fail.
-        Dim retList As List = DirectCast(s.Deserialize(fr), List)
+        Dim retList As List
+        Using fr As New System.Xml.XmlTextReader(listUri.AbsoluteUri)
+            fr.DtdProcessing = DtdProcessing.Ignore
+            ' Elements the classes do not map are passed over; a duplicate key within one keyed
+            ' collection makes deserialization fail.
+            retList = DirectCast(s.Deserialize(fr), List)
 
-        fr.Close()
+            fr.Close()
+        End Using
 
         Return retList
     End Function

@@ -273,11 +273,11 @@ Public MustInherit Class NamedStandardBase
         attrs = New XmlAttributes
         attr = New XmlElementAttribute("fi2" + elementName + "_name")
         attrs.XmlElements.Add(attr)
-        res.Add(typ, "Name", attrs)
+        res.Add(typ, "Names", attrs)
         attrs = New XmlAttributes
         attr = New XmlElementAttribute("fi2" + elementName + "_descr")
         attrs.XmlElements.Add(attr)
-        res.Add(typ, "Description", attrs)
+        res.Add(typ, "Descriptions", attrs)
         attrs = New XmlAttributes
         attr = New XmlElementAttribute("fi2" + elementName + "_parentobject")
         attrs.XmlElements.Add(attr)

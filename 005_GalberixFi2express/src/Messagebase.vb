@@ -114,11 +114,9 @@ Public MustInherit Class Messagebase
 
     ''' <summary>
     ''' Serializes into memory first so the comment and stylesheet instruction can be placed in
-    ''' the DOM before writing. The target file is created before serializing, so a failure
-    ''' leaves it empty or truncated.
+    ''' the DOM before writing. The target file is created only to save the finished document.
     ''' </summary>
     Private Sub SerializeMessage(ByVal filename As String, Optional ByVal stylesheet As String = Nothing, Optional ByVal enableLog As Boolean = False)
-        Dim fs As New FileStream(filename, FileMode.Create)
         Dim ms As New MemoryStream()
         Dim xs As New XmlSerializer(Me.GetType())
         ' Passes the registered prefixes so the root element declares them.
@@ -153,11 +151,13 @@ Public MustInherit Class Messagebase
             serXmlDoc.InsertBefore(p, comment)
         End If
 
-        serXmlDoc.Save(fs)
+        Using fs As New FileStream(filename, FileMode.Create)
+            serXmlDoc.Save(fs)
 
-        ' Closed before validation so the written content is complete when the file is read
-        ' back.
-        fs.Close()
+            ' Closed before validation so the written content is complete when the file is read
+            ' back.
+            fs.Close()
+        End Using
 
         If enableLog Then
             Dim fi = New FileInfo(filename)
@@ -307,20 +307,20 @@ Public MustInherit Class Messagebase
     ''' </summary>
     Friend Shared Function DeserializeMessage(ByVal filename As String, ByVal objectType As Type) As Messagebase
         Dim xs As New XmlSerializer(objectType, "")
-        Dim fs As New FileStream(filename, FileMode.Open)
-        Dim xr As New XmlTextReader(fs)
-        ' Stops the reader from fetching external DTDs or entities.
-        xr.XmlResolver = Nothing
-        Dim ev As New XmlDeserializationEvents
-        ' Unknown elements and attributes are skipped, so extra content in a file does not
-        ' stop loading.
-        ev.OnUnknownElement = AddressOf UnknownElement
-        ev.OnUnknownAttribute = AddressOf UnknownAttribute
-        ev.OnUnreferencedObject = AddressOf UnreferencedObject
-        Dim o = xs.Deserialize(xr, ev)
-        xr.Close()
-        fs.Close()
-        Return o
+        Using fs As New FileStream(filename, FileMode.Open), xr As New XmlTextReader(fs)
+            ' Stops the reader from fetching external DTDs or entities.
+            xr.XmlResolver = Nothing
+            Dim ev As New XmlDeserializationEvents
+            ' Unknown elements and attributes are skipped, so extra content in a file does not
+            ' stop loading.
+            ev.OnUnknownElement = AddressOf UnknownElement
+            ev.OnUnknownAttribute = AddressOf UnknownAttribute
+            ev.OnUnreferencedObject = AddressOf UnreferencedObject
+            Dim o = xs.Deserialize(xr, ev)
+            xr.Close()
+            fs.Close()
+            Return o
+        End Using
     End Function
 
     ''' <summary>

@@ -36,11 +36,11 @@ Public MustInherit Class ObjectBase
                 Dim v As Object
 
                 ' Every Fi2Attribute property is assigned from its attribute, whether or not the
-                ' attribute was found.
+                ' attribute was found; an enum whose attribute is missing keeps its value.
                 readValue = ReadOptionalAttribute(reader, elementName)
                 If p.PropertyType.IsEnum Then
                     ' Enum attributes are matched case-insensitively.
-                    v = [Enum].Parse(p.PropertyType, readValue, True)
+                    v = If(readValue Is Nothing, p.GetValue(Me, Nothing), [Enum].Parse(p.PropertyType, readValue, True))
                 Else
                     Dim pt = p.PropertyType
                     Dim undt = Nullable.GetUnderlyingType(p.PropertyType)
@@ -99,12 +99,12 @@ Public MustInherit Class ObjectBase
 
                     If contAttr.Name.Length > 0 Then
                         ' Names that already start with "fi2" are used unchanged. Otherwise the
-                        ' type's base name is prefixed; for example, s = "building" with Name
-                        ' "ids" gives "fi2building_ids".
+                        ' type's base name is prefixed, as WriteXml does; for example, s =
+                        ' "building" with Name "ids" gives "fi2building_ids".
                         If contAttr.Name.StartsWith("fi2") Then
                             attrName = contAttr.Name
                         Else
-                            attrName = "fi2" + s + "_" + contAttr.Name
+                            attrName = If(s.ToLower.StartsWith("fi2"), "", "fi2") + s + "_" + contAttr.Name
                         End If
                     End If
                     Dim attrType As String = contAttr.GetType.Name
@@ -139,7 +139,7 @@ Public MustInherit Class ObjectBase
                             If (pt.IsEnum) Then
                                 Dim v As Long
                                 v = reader.ReadOptionalEnum(attrName, pt)
-                                p.SetValue(Me, v, Nothing)
+                                p.SetValue(Me, [Enum].ToObject(pt, v), Nothing)
                             ElseIf pt.IsPrimitive Or pt Is GetType(String) Or pt Is GetType(Date) Or pt Is GetType(Decimal) Or pt Is GetType(Object) Then
                                 Dim v As Object
                                 Select Case pt.Name
@@ -174,7 +174,7 @@ Public MustInherit Class ObjectBase
                                 If (collAttr.ItemName.StartsWith("fi2")) Then
                                     itemName = collAttr.ItemName
                                 Else
-                                    itemName = "fi2" + s + "_" + collAttr.ItemName
+                                    itemName = If(s.ToLower.StartsWith("fi2"), "", "fi2") + s + "_" + collAttr.ItemName
                                 End If
                             Else
                                 itemName = collAttr.ItemName
@@ -330,7 +330,7 @@ Public MustInherit Class ObjectBase
                             If collAttr.ItemName.StartsWith("fi2") Then
                                 elmNm = collAttr.ItemName
                             Else
-                                elmNm = If(s.ToLower.StartsWith("fi"), "", "fi2") + s + "_" + collAttr.ItemName
+                                elmNm = If(s.ToLower.StartsWith("fi2"), "", "fi2") + s + "_" + collAttr.ItemName
                             End If
                         Else
                             elmNm = "" + collAttr.ItemName

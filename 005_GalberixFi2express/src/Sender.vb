@@ -21,11 +21,14 @@ Public Class Sender
 
     Private fi2senderdataField As SenderDataCollection = New SenderDataCollection()
 
+    Private mDefaultReference As Value
+
     Public Sub New()
         MyBase.New
         ' Starts with one empty reference, so a new Sender writes an fi2reference unless that
-        ' entry is removed or replaced.
-        Me.fi2referenceField.Add("", "", Nothing, Nothing, Nothing)
+        ' entry is removed or replaced; it gives way as soon as other references are added or
+        ' read, so a loaded Sender holds just the references of its file.
+        mDefaultReference = Me.fi2referenceField.Add("", "", Nothing, Nothing, Nothing)
     End Sub
 
     Public Overridable Sub WriteXml(ByVal writer As System.Xml.XmlWriter)
@@ -38,6 +41,9 @@ Public Class Sender
     <System.Xml.Serialization.XmlElementAttribute("fi2reference")> _
     Public Property References As ValueCollection
         Get
+            If Me.fi2referenceField.Count > 1 AndAlso Me.fi2referenceField.Contains(mDefaultReference) Then
+                Me.fi2referenceField.Remove(mDefaultReference)
+            End If
             Return Me.fi2referenceField
         End Get
         Set(value As ValueCollection)

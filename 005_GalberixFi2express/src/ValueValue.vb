@@ -59,10 +59,11 @@ Public Class ValueValue
         v.Unit = Unit
         v.Valuetype = Valuetype
         Try
-            ' Late-bound call. If Content is Nothing or has no Clone member, the exception is
-            ' swallowed and the copy's Content stays Nothing.
+            ' Late-bound call. If Content is Nothing or has no Clone member, such as a boxed
+            ' number or date, the copy shares the same Content.
             v.Content = Content.clone
         Catch ex As Exception
+            v.Content = Content
 
         End Try
         Return v

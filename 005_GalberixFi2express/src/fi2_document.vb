@@ -57,8 +57,9 @@ Public Class Document
     End Property
 
     ''' <summary>
-    ''' For the document and link choices a non-String value reads back as Nothing, though it
-    ''' stays stored. Setting the value does not change DocumentType.
+    ''' For the document choice a non-String value reads back as Nothing, though it stays
+    ''' stored; the link choice returns its value as stored, a String or a DocumentLink. Setting
+    ''' the value does not change DocumentType.
     ''' </summary>
     <Fi2Choice("", 111, "DocumentType", Nothing)> _
     Public Property DocumentValue() As Object
@@ -67,7 +68,7 @@ Public Class Document
                 Case DocumentChoiceType.fi2document_document
                     Return TryCast(Me.fi2document_documentvalue, String)
                 Case DocumentChoiceType.fi2document_link
-                    Return TryCast(Me.fi2document_documentvalue, String)
+                    Return Me.fi2document_documentvalue
                 Case Else
                     Return Me.fi2document_documentvalue
             End Select

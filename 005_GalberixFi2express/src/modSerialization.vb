@@ -101,7 +101,7 @@ Module modSerialization
         Dim mObj As Object
         ' Read the object if it is the object name
         If reader.LocalName = name Then
-            mObj = elementType.Assembly.CreateInstance(elementType.FullName)
+            mObj = If(elementObject, elementType.Assembly.CreateInstance(elementType.FullName))
             mObj.readxml(reader)
             reader.Read()
         End If
@@ -138,7 +138,7 @@ Module modSerialization
         Dim mNoElementName As Boolean
         For Each value In coll
             mNoElementName = False
-            If elementName = "" Or elementName Is Nothing Then mNoElementName = False
+            If elementName = "" Or elementName Is Nothing Then mNoElementName = True
             ' Strings and generic-typed items are written as text elements through ToString.
             If value.GetType.IsGenericType Or value.GetType Is GetType(String) Then
                 If Not mNoElementName Then

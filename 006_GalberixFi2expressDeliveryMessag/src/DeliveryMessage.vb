@@ -48,7 +48,7 @@ Public Class DeliveryMessage
 
     ''' <summary>
     ''' Passing "" rather than Nothing as basePath keeps each file's relative folder under
-    ''' Documents; Nothing puts every file flat in Documents.
+    ''' Documents; Nothing puts every file flat in Documents, but for a second file of a name.
     ''' </summary>
     Public Sub ZipPackage(ByVal packagename As String, ByVal messageFileName As String, ByVal files As List(Of String), ByVal useCommonDenominator As Boolean)
         ZipPackage(packagename, messageFileName, files, If(useCommonDenominator, "", Nothing), useCommonDenominator)
@@ -126,10 +126,9 @@ Public Class DeliveryMessage
 
                     'check that the file really does exist
                     If lFileinfo.Exists Then
-                        ' With no basePath every file lands flat in Documents, so two files
-                        ' with the same name from different folders map to the same entry
-                        ' name.
-                        If basePath Is Nothing Then
+                        ' With no basePath every file lands flat in Documents; a second file
+                        ' of the same name keeps its folder path below Documents instead.
+                        If basePath Is Nothing AndAlso Not lZipFile.ContainsEntry("Documents/" & lFileinfo.Name) Then
                             'use the defualt documents
                             lZipFile.AddFile(lFile, "Documents")
                         Else
@@ -142,12 +141,12 @@ Public Class DeliveryMessage
                                     lDirectory = lDirectory.Substring(lLowestCommonDirectory.Length)
                                 End If
                             End If
-                            If lDirectory.StartsWith(basePath, StringComparison.OrdinalIgnoreCase) Then
+                            If basePath IsNot Nothing AndAlso lDirectory.StartsWith(basePath, StringComparison.OrdinalIgnoreCase) Then
                                 lDirectory = lDirectory.Substring(basePath.Length)
                             End If
 
                             Dim lFileInfoParent As DirectoryInfo = lFileinfo.Directory
-                            lDirectory = lDirectory.Replace(lFileInfoParent.Root.FullName.ToLower, "")
+                            lDirectory = lDirectory.Replace(lFileInfoParent.Root.FullName, "")
 
                             'add path infront of it
                             lDirectory = "Documents\" & lDirectory
@@ -198,7 +197,7 @@ Public Class DeliveryMessage
             Save(filename)
 
             'add to the file
-            zip1.AddFile(filename)
+            zip1.AddFile(filename, "")
 
             AddHandler zip1.SaveProgress, AddressOf zip1_SaveProgress
 

@@ -1142,9 +1142,8 @@ Public Class SchemeConstraint
         Else
             Me.Id = id
         End If
-        ' The scheme receives the id argument as given, not Me.Id. When a GUID was generated
-        ' above, the two ids differ.
-        mScheme = New Fi2ress.Scheme(id, name, url)
+        ' The scheme receives Me.Id, so a generated GUID is shared by both.
+        mScheme = New Fi2ress.Scheme(Me.Id, name, url)
     End Sub
 
     ''' <summary>

@@ -105,8 +105,11 @@ Public Class ListConstraint
         Else
             Me.Id = id
         End If
-        ' The list always starts empty here, whatever was passed after the id.
+        ' The values passed after the id become the list's items, in order.
         mListValues = New ConstraintListValueCollection
+        For Each value As String In values
+            mListValues.Add(New ConstraintListValue(value))
+        Next
     End Sub
 
     <Fi2Collection("", "fi2list_item")> _

@@ -97,6 +97,11 @@ Public Class MessageTests
         Assert.Equal("M-1", back.Messageheader.Messageid)
         Assert.Equal("1.3", back.Messageheader.Version)
         Assert.Equal("Tests", back.Messageheader.Sender.SystemIdentity)
+        back.Save(file)
+        Assert.Equal(1, Galberix.Fi2express.DeliveryMessage.DeliveryMessage.Load(file).Messageheader.Sender.References.Count)
+
+        Dim link As New DocumentLink() With {.Value = "http://docs.example/a.pdf"}
+        Assert.Same(link, New Document() With {.DocumentValue = link}.DocumentValue)
     End Sub
 
     <Fact>
@@ -104,6 +109,7 @@ Public Class MessageTests
         Dim msg As New DeliverySpecificationMessage()
         msg.Messagedata.Constraints.Add(New NumericConstraint(0D, 100D))
         msg.Messagedata.Constraints.Add(New StringConstraint() With {.MaxLength = 20})
+        msg.Messagedata.Constraints.Add(New ListConstraint("L-1", "A", "B"))
         Dim file = TempFile("spec.xml")
         msg.Save(file)
 
@@ -113,6 +119,9 @@ Public Class MessageTests
         Assert.Equal(100D, numeric.MaxValue)
         Assert.Equal(msg.Messagedata.Constraints(0).Id, numeric.Id)
         Assert.Equal(20, Assert.IsType(Of StringConstraint)(back.Messagedata.Constraints(1)).MaxLength)
+        Dim list = Assert.IsType(Of ListConstraint)(back.Messagedata.Constraints(2))
+        Assert.Equal("L-1", list.Id)
+        Assert.Equal({"A", "B"}, list.Listvalues.Select(Function(v) CStr(v.Value)))
     End Sub
 
     <Fact>
@@ -124,6 +133,9 @@ Public Class MessageTests
             docs.Add(doc)
         Next
         docs.Add(TempFile("missing.txt"))
+        Directory.CreateDirectory(TempFile("sub"))
+        File.WriteAllText(TempFile("sub/a.txt"), "sub a")
+        docs.Add(TempFile("sub/a.txt"))
         Dim msg As New Galberix.Fi2express.DeliveryMessage.DeliveryMessage()
         msg.Messageheader.Messageid = "Z-1"
         Dim package = TempFile("package.zip")
@@ -131,10 +143,61 @@ Public Class MessageTests
         msg.ZipPackage(package, "zipped.xml", docs)
 
         Using zip = ZipFile.Read(package)
-            Assert.Equal({"Documents/a.txt", "Documents/b.txt", "zipped.xml"}, zip.EntryFileNames.OrderBy(Function(n) n))
+            Dim names = zip.EntryFileNames.OrderBy(Function(n) n).ToList()
+            Assert.Equal({"Documents/a.txt", "Documents/b.txt"}, names.Take(2))
+            Assert.Equal(4, names.Count)
+            Assert.EndsWith("sub/a.txt", names(2))
             zip("zipped.xml").Extract(TempFile("out"), ExtractExistingFileAction.OverwriteSilently)
         End Using
         Assert.Equal("Z-1", Galberix.Fi2express.DeliveryMessage.DeliveryMessage.Load(Path.Combine(TempFile("out"), "zipped.xml")).Messageheader.Messageid)
+    End Sub
+
+    <Fi2Serializable("fi2sample")>
+    Public Class Fi2Sample
+        Inherits ObjectBase
+        <Fi2Attribute("choice")> Public Property Choice As DocumentChoiceType = DocumentChoiceType.fi2document_document
+        <Fi2Element("kind", 1)> Public Property Kind As DocumentChoiceType?
+        <Fi2Element("text", 2)> Public Property Text As String
+    End Class
+
+    Public Class FileSample
+        Inherits ObjectBase
+        <Fi2Collection("", "sysid", 1)> Public Property SysIds As New SysIdCollection
+    End Class
+
+    Private Shared Function RoundTrip(Of T As {ObjectBase, New})(obj As T, Optional text As String = Nothing) As T
+        If text Is Nothing Then
+            Dim sb As New Text.StringBuilder
+            Using w = Xml.XmlWriter.Create(sb)
+                w.WriteStartElement("x")
+                obj.WriteXml(w)
+                w.WriteEndElement()
+            End Using
+            text = sb.ToString()
+        End If
+        Dim back As New T
+        Using r = Xml.XmlReader.Create(New StringReader(text))
+            r.MoveToContent()
+            back.ReadXml(r)
+        End Using
+        Return back
+    End Function
+
+    <Fact>
+    Public Sub ObjectsReadBackWhatTheyWriteWhateverTheirNames()
+        Assert.Equal("T", RoundTrip(New Fi2Sample() With {.Text = "T"}).Text)
+        Dim files As New FileSample()
+        files.SysIds.Add("S-1")
+        Assert.Equal("S-1", RoundTrip(files).SysIds.Single().Id)
+
+        ' An enum attribute left out keeps its value; an enum element is read into its property.
+        Dim read = RoundTrip(New Fi2Sample(), "<x><fi2sample_kind>fi2document_document</fi2sample_kind></x>")
+        Assert.Equal(DocumentChoiceType.fi2document_document, read.Choice)
+        Assert.Equal(DocumentChoiceType.fi2document_document, read.Kind)
+
+        Dim map = NamedStandardBase.GetOverrides(GetType(Element), "element")
+        Assert.Equal("fi2element_name", map(GetType(Element), "Names").XmlElements(0).ElementName)
+        Assert.Equal("fi2element_descr", map(GetType(Element), "Descriptions").XmlElements(0).ElementName)
     End Sub
 
     <Fact>
