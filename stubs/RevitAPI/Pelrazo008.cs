@@ -7,7 +7,8 @@
 //   PARAM<TAB>guid<TAB>name<TAB>ParameterType<TAB>group name
 // Binding a definition to categories (Document.ParameterBindings.Insert) gives every element of
 // those categories the parameter (<parameter name type guid />, no value); elements of those
-// categories created later do not get it.
+// categories created later do not get it. A definition that elements of other categories hold is
+// bound already: Insert refuses it, and ReInsert binds it to the categories given.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -323,8 +324,30 @@ namespace Autodesk.Revit.DB
             _document = document;
         }
 
-        /// <summary>False when an element of the categories holds the parameter already.</summary>
+        /// <summary>False when an element of the categories holds the parameter already, or when
+        /// the definition is bound to other categories (ReInsert changes a binding).</summary>
         public bool Insert(Definition definition, Binding binding, BuiltInParameterGroup group)
+        {
+            HashSet<string> names = new HashSet<string>(((ElementBinding)binding).Categories.Select(c => c.Name));
+            if (_document.AllElements().Any(e => e.Category != null && !names.Contains(e.Category.Name) && e.GetParameters(definition.Name).Count > 0))
+            {
+                return false;
+            }
+            return ReInsert(definition, binding, group);
+        }
+
+        /// <summary>The categories whose elements hold the parameter.</summary>
+        public Binding get_Item(Definition definition)
+        {
+            CategorySet set = new CategorySet();
+            foreach (Element e in _document.AllElements().Where(e => e.Category != null && e.GetParameters(definition.Name).Count > 0))
+            {
+                set.Insert(_document.Settings.Categories.get_Item(e.Category.Name));
+            }
+            return set.Items.Count == 0 ? null : new InstanceBinding { Categories = set };
+        }
+
+        public bool ReInsert(Definition definition, Binding binding, BuiltInParameterGroup group)
         {
             _document.CheckModifiable();
             ExternalDefinition shared = definition as ExternalDefinition;

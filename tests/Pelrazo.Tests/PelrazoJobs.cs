@@ -95,6 +95,8 @@ namespace Pelrazo.Tests
             Assert.True(room.LookupParameter("Rum GUID").IsShared);
             Assert.Equal(StorageType.Double, room.LookupParameter("Rum BRA").StorageType);
             Assert.NotNull(doc.GetElement(new ElementId(31)).LookupParameter("Dörrtyp"));
+            Assert.NotNull(doc.GetElement(new ElementId(31)).LookupParameter("Tillverkare")); // bound to windows first
+            Assert.NotNull(doc.GetElement(new ElementId(32)).LookupParameter("Tillverkare"));
             Assert.NotNull(doc.ProjectInformation.LookupParameter("Fastighet"));
             Assert.Null(doc.GetElement(new ElementId(11)).LookupParameter("Rum GUID"));
         }
@@ -214,6 +216,10 @@ namespace Pelrazo.Tests
 
             Assert.Equal("01.20", selected.LookupParameter("Rumstyp").AsString());
             Assert.Null(E(doc, 21).LookupParameter("Rumstyp").AsString());
+
+            // no parameters file chosen yet: searching finds nothing to search
+            ACSettings.Instance.PelrazoParametersXmlPathFile = "";
+            Show(new Pelrazo.Forms.FrmSetObjectAttributes(new System.Collections.Generic.List<Room> { selected }), "txtSearch=01\nCancel\n");
         }
 
         [Fact]
@@ -225,11 +231,13 @@ namespace Pelrazo.Tests
             InTransaction(doc, () => { E(doc, 21).LookupParameter("Rum GUID").Set("g-101"); E(doc, 22).LookupParameter("Rum GUID").Set("g-102"); });
             ACSettings.Instance.PelrazoParametersXmlPathFile = Path.Combine(Data, "parameters.xml");
 
-            // Browse Excel reads the host machine's registry; rooms.xlsx has a third row whose GUID no room holds
+            // Browse Excel reads the host machine's registry; rooms.xlsx has a third row whose GUID no room holds;
+            // there is an Excel box for each Xml box, though rooms have fewer identity data parameters
             string screen = Show(new Pelrazo.Forms.FrmImportXLParamVals(), "btnBrowseExcel\n" + Path.Combine(Data, "rooms.xlsx") +
-                "\ncmbWhereXmlParams=Rum GUID\ncmbWhereExcelParams=GUID\nXml1=Rum BRA\nExcel1=BRA\nImport Data\nOK\n");
+                "\ncmbWhereXmlParams=Rum GUID\ncmbWhereExcelParams=GUID\nXml1=Rum BRA\nExcel1=BRA\nExcel2=Select\nImport Data\nOK\n");
 
             Assert.Contains("2 parameter(s) have been updated", screen);
+            Assert.DoesNotContain("no such box", screen);
             Assert.Equal(12.5, E(doc, 21).LookupParameter("Rum BRA").AsDouble() / 1.0.SquareMeterToSquareFoot(), 6);
             Assert.Equal(20, E(doc, 22).LookupParameter("Rum BRA").AsDouble() / 1.0.SquareMeterToSquareFoot(), 6);
         }

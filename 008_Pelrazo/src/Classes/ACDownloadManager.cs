@@ -44,6 +44,11 @@ namespace Pelrazo.Classes
 
     private void client_DownloadFileCompleted(object sender, AsyncCompletedEventArgs e)
     {
+      if (e.Error != null)
+      {
+        ACHelper.ShowMessageInformation("Download of " + DownloadUrl + " failed: " + e.Error.Message);
+        return;
+      }
       FrmSetObjectAttributes.AddDownloadedXmlInfoToListView(XmlPathFileToDownload);
     }
   }

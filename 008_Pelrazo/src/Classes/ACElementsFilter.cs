@@ -22,8 +22,8 @@ namespace Pelrazo.Classes
     {
       return (pElement is Wall
         || pElement is Room
-        || pElement.Category.Name == "Doors"
-        || pElement.Category.Name == "Windows");
+        || pElement.Category != null && pElement.Category.Name == "Doors"
+        || pElement.Category != null && pElement.Category.Name == "Windows");
     }
 
     public bool AllowReference(Reference pReference, XYZ point)

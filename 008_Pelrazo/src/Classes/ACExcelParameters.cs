@@ -31,6 +31,7 @@ namespace Pelrazo.Classes
           excelReader.GetValues(values);
           sheet.Rows.Add(values);
         }
+      excelReader.Close();
       if (dataSet == null) return;
       DataTableCollection dataTableCollection = dataSet.Tables;
       if (dataTableCollection.Count == 0) return;
@@ -56,8 +57,6 @@ namespace Pelrazo.Classes
           
         this.Add(rowParameters);
       }
-
-      excelReader.Close();
     }
   }
 }

@@ -272,7 +272,7 @@ namespace Pelrazo.Classes
 			FilteredElementCollector collector = new FilteredElementCollector(pDocument);
 			List<Element> wallsList = collector.OfClass(typeof(Wall)).ToList();
 			List<Wall> listWalls	= wallsList.Select(e=>new{e, pLevel = ACVersionHandler.GetLevel(e)})
-				.Where(c=>c.e is Wall && (c.pLevel.Elevation == levelElevation))
+				.Where(c=>c.e is Wall && c.pLevel != null && (c.pLevel.Elevation == levelElevation))
 				.Select(c=>c.e as Wall).ToList();
 			return listWalls;
 		}
@@ -467,7 +467,11 @@ namespace Pelrazo.Classes
 			RegistryKey ndpKey = Registry.LocalMachine.OpenSubKey(subkey);
 			string[] installedVersionNames = ndpKey.GetSubKeyNames();
 			
-			bool versionFound = installedVersionNames.Contains("v4");
+			// 4.0 has a v4 key too; 4.5 and later give v4\Full a Release of at least 378389.
+			RegistryKey fullKey = ndpKey.OpenSubKey(@"v4\Full");
+			bool versionFound = installedVersionNames.Contains("v4") && fullKey != null && Convert.ToInt32(fullKey.GetValue("Release", 0)) >= 378389;
+			if (fullKey != null) fullKey.Close();
+			ndpKey.Close();
 			
 			if (!versionFound)
 			{

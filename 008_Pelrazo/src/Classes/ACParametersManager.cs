@@ -400,7 +400,8 @@ namespace Pelrazo.Classes
 
                 if (revitConvertedPointsList.Count > 0)
                 {
-                    Galberix.Fi2express.Polygon aPolygon = new Galberix.Fi2express.Polygon();
+                    // an inner loop (a hole) goes into the polygon of the outer loop
+                    Galberix.Fi2express.Polygon aPolygon = isParentPolygon || revitPolygonCollection.Count == 0 ? new Galberix.Fi2express.Polygon() : revitPolygonCollection[revitPolygonCollection.Count - 1];
                     Galberix.Fi2express.VertexCollection vertexCollection = new Galberix.Fi2express.VertexCollection();
                     foreach (var pointMM in revitConvertedPointsList)
                     {
@@ -419,7 +420,8 @@ namespace Pelrazo.Classes
                         aPolygon.Interferences.Add(interference);
                     }
 
-                    revitPolygonCollection.Add(aPolygon);
+                    if (!revitPolygonCollection.Contains(aPolygon))
+                        revitPolygonCollection.Add(aPolygon);
                 }
 
                 isParentPolygon = false;

@@ -112,14 +112,15 @@ namespace Pelrazo.Classes
                         if (parameter.Definition.ParameterType == ParameterType.Text)
                         {
                             parameter.Set(pParameterToUpdate.Value);
+                            this.ParametersUpdatedCount ++;
                         }
                         else if (parameter.Definition.ParameterType == ParameterType.Area)
                         {
                             double valueAsSquareMeter = ACExtensions.SquareMeterToSquareFoot(Convert.ToDouble(pParameterToUpdate.Value));
                             parameter.Set(valueAsSquareMeter);
+                            this.ParametersUpdatedCount ++;
                         }
                     }
-                    this.ParametersUpdatedCount ++;
                 }
                
             }

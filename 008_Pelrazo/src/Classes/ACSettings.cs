@@ -79,9 +79,11 @@ namespace Pelrazo.Classes
         void SerializeToXML(ACSettings pSettings, string xmlPathFile)
         {
             XmlSerializer serializer = new XmlSerializer(typeof(ACSettings));
-            TextWriter textWriter = new StreamWriter(xmlPathFile);
-            serializer.Serialize(textWriter, pSettings);
-            textWriter.Close();
+            using (TextWriter textWriter = new StreamWriter(xmlPathFile))
+            {
+                serializer.Serialize(textWriter, pSettings);
+                textWriter.Close();
+            }
         }
 
         ACSettings DeserializeFromXml(string xmlPathFile)

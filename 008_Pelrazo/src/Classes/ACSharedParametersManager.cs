@@ -132,6 +132,15 @@ namespace Pelrazo.Classes
                 InstanceBinding instanceBinding = Document.Application.Create.NewInstanceBinding(categorySet);
                 Definition dParameterDefinition = CreateOrGetParameterDefinition(pParameterInfo, Document);
                 bool isBinding = Document.ParameterBindings.Insert(dParameterDefinition, instanceBinding, pParameterInfo.ParameterGroup);
+                if (!isBinding)
+                {
+                    // bound already (to other categories): bind it to those and this one
+                    ElementBinding existingBinding = Document.ParameterBindings.get_Item(dParameterDefinition) as ElementBinding;
+                    if (existingBinding != null)
+                        foreach (Category existingCategory in existingBinding.Categories)
+                            categorySet.Insert(existingCategory);
+                    Document.ParameterBindings.ReInsert(dParameterDefinition, Document.Application.Create.NewInstanceBinding(categorySet), pParameterInfo.ParameterGroup);
+                }
             }
         }
         #endregion

@@ -221,7 +221,8 @@ namespace Pelrazo.Forms
                 int diffPointY = 27;
 
                 // to show minimum parameters on UI between Xml and Excel
-                int lastIndex = cmbWhereXmlParams.Items.Count <= 0 ? paramsList.Count - 1 : Math.Min(cmbWhereXmlParams.Items.Count - 1, paramsList.Count - 1);
+                int xmlComboBoxesCount = pnlParameters.Controls.OfType<ComboBox>().Count(c => c.Tag != null && c.Tag.ToString().StartsWith("Xml"));
+                int lastIndex = xmlComboBoxesCount <= 0 ? paramsList.Count - 1 : Math.Min(xmlComboBoxesCount, paramsList.Count - 1);
 
                 this.RemoveComboBoxes(false);
 

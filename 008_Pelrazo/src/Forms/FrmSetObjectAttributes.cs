@@ -341,6 +341,8 @@ namespace Pelrazo.Forms
         private void txtSearch_TextChanged(object sender, EventArgs e)
         {
             List<ACXmlListItem> pXmlListItemList = new List<ACXmlListItem>();
+            if (this.XmlListItemList == null)
+                return; // no class list loaded yet
 
             string searchText = this.txtSearch.Text;
             if (searchText == "")
