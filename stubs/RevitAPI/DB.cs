@@ -399,6 +399,11 @@ namespace Autodesk.Revit.DB
     {
     }
 
+    public enum TemporaryViewMode
+    {
+        TemporaryHideIsolate,
+    }
+
     public enum ViewType
     {
         Undefined,
@@ -435,7 +440,7 @@ namespace Autodesk.Revit.DB
             {
                 return false;
             }
-            if (e.IsHidden(this))
+            if (e.IsHidden(this) || _tempHidden.Contains(e.Id.IntegerValue))
             {
                 return false;
             }
@@ -457,6 +462,12 @@ namespace Autodesk.Revit.DB
         }
 
         internal IEnumerable<int> TemporarilyHidden { get { return _tempHidden; } }
+
+        public void DisableTemporaryViewMode(TemporaryViewMode mode)
+        {
+            _tempHidden.Clear();
+            RevitStandIn.Host.Log.WriteLine("[host] view '" + Name + "': temporary hide/isolate reset");
+        }
     }
 
     public partial class ViewSheet : View
@@ -782,6 +793,10 @@ namespace Autodesk.Revit.DB
 
         public bool Close(bool saveModified)
         {
+            if (IsClosed)
+            {
+                throw new Autodesk.Revit.Exceptions.InvalidOperationException("The document is closed.");
+            }
             if (OpenTransaction != null)
             {
                 throw new Autodesk.Revit.Exceptions.InvalidOperationException("Cannot close while a transaction is open.");

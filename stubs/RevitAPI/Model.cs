@@ -30,7 +30,8 @@
 //   Doubles are written with the invariant culture, in internal units (feet).
 // - view: viewType (a ViewType name), level (a plan shows the elements of its level and
 //   those without one; a view without level shows all), hidden (ids hidden in the view).
-//   Temporary hiding (View.HideElementsTemporary) is kept in memory only, as in the host.
+//   Temporary hiding (View.HideElementsTemporary, reset by DisableTemporaryViewMode) is kept in
+//   memory only, as in the host; the view does not show those elements meanwhile.
 // - sheet: number and name; the PDF printer names its file "<title> - Sheet - <number> - <name>.pdf".
 // - <model> attributes: activeView, printer (the selected print driver), currentPrintSetting,
 //   currentViewSheetSet, nextId (next id to give; default max id + 1).

@@ -36,9 +36,9 @@ namespace PrintSheetsToPdf.Tests
             Directory.Delete(_dir, true);
         }
 
-        private Result Run(Type command, string answers)
+        private Result Run(Type command, string answers, UIApplication ui = null)
         {
-            UIApplication ui = Host.OpenModel(Path.Combine(_dir, "house.rvt"));
+            ui = ui ?? Host.OpenModel(Path.Combine(_dir, "house.rvt"));
             Host.Input = new StringReader(answers);
             string message;
             return RevitHost.Program.RunCommand(command, ui, Host.Input, _log, out message);
@@ -49,6 +49,8 @@ namespace PrintSheetsToPdf.Tests
         {
             string print = Path.Combine(_dir, "print");
             File.Copy(Path.Combine(print, "A_House.rvt"), Path.Combine(print, "A_House.0001.rvt")); // a backup: skipped
+            // sheets numbered otherwise print under names the command does not look for
+            File.WriteAllText(Path.Combine(print, "D_Shed.rvt"), File.ReadAllText(Path.Combine(print, "A_House.rvt")).Replace("number=\"Template", "number=\"Other"));
 
             Assert.Equal(Result.Succeeded, Run(typeof(CommandPrintSheetsToPdf), print + "\nYes\n"));
 
@@ -56,8 +58,11 @@ namespace PrintSheetsToPdf.Tests
             Assert.Equal(new[] { "A_House_2D.pdf", "A_House_3D.pdf", "B_Garage_2D.pdf", "C_Office_2D.pdf", "C_Office_3D.pdf" },
                 Directory.GetFiles(dated).Select(Path.GetFileName).OrderBy(n => n).ToArray());
             Assert.StartsWith("%PDF", File.ReadAllText(Path.Combine(dated, "C_Office_3D.pdf")));
-            Assert.Empty(Directory.GetFiles(Path.Combine(_dir, "profile", "Documents")));
+            Assert.All(Directory.GetFiles(Path.Combine(_dir, "profile", "Documents")), f => Assert.Contains("D_Shed", f));
             string log = File.ReadAllText(Path.Combine(print, "LogInfo", "PrintSheetsToPdfsLogFile.log"));
+            Assert.Contains("moving the 3D pdf failed", log);
+            Assert.Equal(2, log.Split(new[] { "Export successful." }, StringSplitOptions.None).Length - 1); // A_House, C_Office
+            Assert.Contains("Export failed.", log);
             Assert.Contains("Printing model file: B_Garage.rvt", log);
             Assert.Contains("pViewSheet == null", log);
             Assert.Contains("Process ended", log);
@@ -81,7 +86,9 @@ namespace PrintSheetsToPdf.Tests
         [Fact]
         public void ResetFilterShowsEveryElementOfTheActiveView()
         {
-            Assert.Equal(Result.Succeeded, Run(typeof(CommandResetFilter), ""));
+            UIApplication ui = Host.OpenModel(Path.Combine(_dir, "house.rvt"));
+            Run(typeof(CommandShowWindowsElements), "12 13\n", ui); // hides the others temporarily
+            Assert.Equal(Result.Succeeded, Run(typeof(CommandResetFilter), "", ui));
             Assert.Contains("view 'Level 1' zoomed to fit 5 element(s): 10 11 12 13 14", _log.ToString());
         }
 

@@ -46,6 +46,7 @@ namespace Pelrazo.Classes
     {
       if (e.Error != null)
       {
+        if (File.Exists(XmlPathFileToDownload)) File.Delete(XmlPathFileToDownload); // a partial file is no class list
         ACHelper.ShowMessageInformation("Download of " + DownloadUrl + " failed: " + e.Error.Message);
         return;
       }

@@ -31,6 +31,7 @@ namespace PrintSheetsToPdf.Commands
         private Document _CurrentDocument = null;
         private List<string> _RevitFileNamesFiltered = null;
         private string _SelectedPath = "";
+        private bool _CurrentExportFailed = false;
 
         public Result Execute(ExternalCommandData pExternalCommandData, ref string message, ElementSet pElements)
         {
@@ -139,6 +140,10 @@ namespace PrintSheetsToPdf.Commands
                 }
                 else
                 {
+                    if (_CurrentDocument != null && _CurrentDocument.IsValidObject)
+                    {
+                        _CurrentDocument.Close();
+                    }
                     _CurrentModelIndex += 1;
                     _CurrentPdfType = PdfType.PdfType2D;
                 }
@@ -180,7 +185,10 @@ namespace PrintSheetsToPdf.Commands
             WriteLogFile(" ");
             WriteLogFile("Process ended at '" + DateTime.Now + "'");
             Process.Start(_LogFilePathFile);
-            _CurrentDocument.Close();
+            if (_CurrentDocument != null && _CurrentDocument.IsValidObject)
+            {
+                _CurrentDocument.Close();
+            }
         }
 
         private void _CurrentDocument_DocumentPrinted(object sender, DocumentPrintedEventArgs e)
@@ -201,7 +209,8 @@ namespace PrintSheetsToPdf.Commands
                     if (_CurrentDocument != null)
                     {
                         _CurrentDocument.Close();
-                        WriteLogFile("\tExport successful.");
+                        WriteLogFile(_CurrentExportFailed ? "\tExport failed." : "\tExport successful.");
+                        _CurrentExportFailed = false;
                         WriteLogFile("=======================================================================");
                         _CurrentModelIndex += 1;
                     }
@@ -297,6 +306,7 @@ namespace PrintSheetsToPdf.Commands
                 }
                 catch
                 {
+                    return false;
                 }
             }
 
@@ -365,8 +375,10 @@ namespace PrintSheetsToPdf.Commands
                     File.Delete(filePath);
                 }
             }
-            catch
+            catch (Exception err)
             {
+                WriteLogFile("\tmoving the " + sheetName + " pdf failed: " + err.Message);
+                _CurrentExportFailed = true;
             }
         }
 

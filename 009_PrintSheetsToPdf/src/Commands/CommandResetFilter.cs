@@ -17,6 +17,7 @@ namespace PrintSheetsToPdf.Commands
         {
             ACApplication.ExternalCommandData = pExternalCommandData;
             Document pDocument = ACApplication.Document;
+            pDocument.ActiveView.DisableTemporaryViewMode(TemporaryViewMode.TemporaryHideIsolate);
 
             FilteredElementCollector collector = new FilteredElementCollector(pDocument, pDocument.ActiveView.Id);
             var pElementIds = collector.Where(e => e != null).Select(e => e.Id).ToList();
