@@ -293,7 +293,7 @@ namespace Pelrazo
                 Entity entity = pElement.GetEntity(schema);
                 if (entity.IsValid())
                 {
-                    foreach (string fieldName in pNamesValuesCollection.Keys)
+                    foreach (string fieldName in pNamesValuesCollection.AllKeys)
                     {
                         string data = entity.Get<string>(schema.GetField(fieldName));
                         pNamesValuesCollection[fieldName] = data;

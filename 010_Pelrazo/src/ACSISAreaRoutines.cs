@@ -63,6 +63,8 @@ namespace Pelrazo
                 {
                     ACHelper.ShowExceptionInfo(ex);
                 }
+                ACHelper.FrmProgressBar.Close();
+                return false;
             }
 
             using (Transaction generatedAreaLinesTransaction = new Transaction(ACApplication.Document, "SISArea"))
@@ -139,6 +141,8 @@ namespace Pelrazo
                     {
                         ACHelper.ShowExceptionInfo(ex);
                     }
+                    ACHelper.FrmProgressBar.Close();
+                    return false;
                 }
             }
             return true;
@@ -206,7 +210,7 @@ namespace Pelrazo
 
                 Level currentWallLevel = Pelrazo.Classes.ACVersionHandler.GetLevel(wallInfo.Wall);
                 double currentWallLevelElevation = currentWallLevel.Elevation;
-                Parameter unconnectedHeightParam = wallInfo.Wall.get_Parameter(BuiltInParameter.WALL_BASE_OFFSET);
+                Parameter unconnectedHeightParam = wallInfo.Wall.get_Parameter(BuiltInParameter.WALL_USER_HEIGHT_PARAM);
                 if (unconnectedHeightParam != null)
                 {
                     double unconnectedHeight = unconnectedHeightParam.AsDouble();
@@ -1045,7 +1049,7 @@ namespace Pelrazo
             {
                 foreach (GeometryInstance geometryInstance in geometryInstancesList)
                 {
-                    GeometryElement geometryElement = geometryInstance.Symbol.get_Geometry(geometryOptions);
+                    GeometryElement geometryElement = geometryInstance.Symbol.get_Geometry(geometryOptions)?.GetTransformed(geometryInstance.Transform);
                     if (geometryElement != null)
                     {
                         foreach (GeometryObject geometryObject in geometryElement)

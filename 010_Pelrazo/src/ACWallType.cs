@@ -83,6 +83,9 @@ namespace Pelrazo
                 XYZ pMidPoint = pLocationCurve.Curve.Tessellate()[tempCount / 2];
                 XYZ pPoint1 = ACVersionHandler.GetEndPoint(pLocationCurve.Curve, 0);
                 XYZ pPoint2 = ACVersionHandler.GetEndPoint(pLocationCurve.Curve, 1);
+                pMidPoint = new XYZ(pMidPoint.X, pMidPoint.Y, z);
+                pPoint1 = new XYZ(pPoint1.X, pPoint1.Y, z);
+                pPoint2 = new XYZ(pPoint2.X, pPoint2.Y, z);
                 Arc pArc = ACVersionHandler.GetArc(pPoint1, pPoint2, pMidPoint);
                 return pArc;
             }

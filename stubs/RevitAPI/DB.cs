@@ -82,6 +82,7 @@ namespace Autodesk.Revit.DB
         FUNCTION_PARAM = -1001,
         ROOM_DEPARTMENT = -1002,
         WALL_BASE_OFFSET = -1003,
+        WALL_USER_HEIGHT_PARAM = -1004,
     }
 
     public enum StorageType

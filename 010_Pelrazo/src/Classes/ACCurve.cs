@@ -75,6 +75,8 @@ namespace Pelrazo.Classes
             double angleInRad = AngleInRadiansOfLine;
             if (isFirstSide)
                 angleInRad += Math.PI / 2.0;
+            else
+                angleInRad -= Math.PI / 2.0;
 
             ACCurve newCurve = new ACCurve();
 

@@ -83,7 +83,8 @@ namespace Pelrazo.Classes
                 ValueList = string.Copy(ValueList),
                 Group = string.Copy(Group),
                 Type = string.Copy(Type),
-                Title = string.Copy(Title)
+                Title = string.Copy(Title),
+                TitleType = TitleType
             };
         }
     }
