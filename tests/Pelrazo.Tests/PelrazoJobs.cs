@@ -158,6 +158,10 @@ namespace Pelrazo.Tests
             Assert.Equal(new[] { 21, 22 }.Select(id => doc.GetElement(new ElementId(id)).LookupParameter("Rum GUID").AsString()),
                 data.Spaces.Select(sp => sp.GuidAttribute));
             Assert.Equal("006", message.Messagedata.ViewList[0].ViewId);
+            // the shaft in room 22 is a hole in the room's one polygon
+            var polygons = data.Spaces[1].Areas.Single(a => a.Title == "Rum Area").Shapes[0].Polygons;
+            Assert.Single(polygons[0].Interferences);
+            Assert.Single(polygons);
             Assert.Equal(2, message.Messagedata.ViewList[0].ViewItems[0].ViewItems[0].ViewItems[0].ViewItems.Count);
         }
 
