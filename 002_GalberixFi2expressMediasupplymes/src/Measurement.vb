@@ -177,7 +177,7 @@ Public Class Quantity
     Inherits Galberix.Fi2express.ObjectBase
 
     ''' <summary>
-    ''' Leaves a, Classes and Values as Nothing.
+    ''' Leaves Amount, Classes and Values as Nothing.
     ''' </summary>
     Public Sub New()
 
@@ -230,7 +230,7 @@ Public Class Quantity
     ''' Holds the number and unit that the constructors set.
     ''' </summary>
     <Galberix.Fi2express.Fi2Element("quantity")> _
-    Public Property a() As Galberix.Fi2express.UnitValue
+    Public Property Amount() As Galberix.Fi2express.UnitValue
         Get
             Return mQuantity
         End Get
@@ -293,7 +293,7 @@ Public Class Period
 
     Private mPeriodChoice As Object
     ''' <summary>
-    ''' XmlSerializer reads this field to pick the element name for b. Set it to match b's
+    ''' XmlSerializer reads this field to pick the element name for Item. Set it to match Item's
     ''' runtime type: IntervalPeriod for an IntervalPeriod object, NamePeriod for a NamePeriod
     ''' object. A mismatch makes serialization throw.
     ''' </summary>
@@ -305,7 +305,7 @@ Public Class Period
     <System.Xml.Serialization.XmlElementAttribute("IntervalPeriod", GetType(Galberix.Fi2express.Mediasupplymessage.IntervalPeriod)), _
      System.Xml.Serialization.XmlElementAttribute("NamePeriod", GetType(Galberix.Fi2express.Mediasupplymessage.NamePeriod)), _
      System.Xml.Serialization.XmlChoiceIdentifierAttribute("PeriodChoice")> _
-    Public Property b() As Object
+    Public Property Item() As Object
         Get
             Return mPeriodChoice
         End Get
@@ -452,7 +452,7 @@ Public Enum MediaFigureChoiceType As Integer
 End Enum
 
 ''' <summary>
-''' Member names must match the element names given on Period.b, because XmlSerializer maps the
+''' Member names must match the element names given on Period.Item, because XmlSerializer maps the
 ''' choice to an element by name.
 ''' </summary>
 Public Enum PeriodChoiceType As Integer

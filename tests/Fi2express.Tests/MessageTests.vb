@@ -65,8 +65,8 @@ Public Class MessageTests
         Assert.Equal(2, back.Messagedata.Supplynodes.Count)
         Assert.Equal("N-7", back.Messagedata.Supplynodes(0).NodeIdentities(0).ToString())
         Dim quantities = Assert.IsType(Of Measurement)(back.Messagedata.Supplynodes(0).MediaFigures(0)).Quantities
-        Assert.Equal({3.5, 2.0}, quantities.Select(Function(q) q.a.Value))
-        Assert.Equal("m3", quantities(0).a.Unit)
+        Assert.Equal({3.5, 2.0}, quantities.Select(Function(q) q.Amount.Value))
+        Assert.Equal("m3", quantities(0).Amount.Unit)
         Assert.IsType(Of MediaConsumption)(back.Messagedata.Supplynodes(0).MediaFigures(1))
         Assert.Equal("N-8", back.Messagedata.Supplynodes(1).NodeIdentities(0).ToString())
     End Sub
