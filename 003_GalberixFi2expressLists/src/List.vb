@@ -69,9 +69,7 @@ Public Class List
             End If
         Next
 
-        ' Nothing converts to False for a Boolean return, so reaching here means no match in this
-        ' subtree.
-        Return Nothing
+        Return False
 
     End Function
 
@@ -201,8 +199,6 @@ Public Class List
         xws.Encoding = System.Text.Encoding.UTF8
         xws.Indent = True
 
-        Dim sb As New System.Text.StringBuilder
-
         Using f As System.IO.FileStream = New System.IO.FileStream(filename, IO.FileMode.Create)
             Using xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(f, xws)
 
@@ -234,8 +230,7 @@ Public Class List
         End If
         ' An absolute file path becomes a file: URI; a relative path passes the check above but
         ' makes this constructor throw UriFormatException.
-        Dim Uri As Uri = New Uri(listpath)
-        Return Load(Uri)
+        Return Load(New Uri(listpath))
     End Function
 
     ''' <summary>
@@ -268,7 +263,7 @@ Public Class List
     Public Shared Function Load(ByVal listId As String, ByVal folderAddress As String) As List
         ' Fix for when no ending slash is present in folderAddress:
         '  "http://www.fi2.se/valuelist" => "http://www.fi2.se/valuelist/"
-        If Not folderAddress Is Nothing AndAlso Not DirectCast(folderAddress.TrimEnd(), String).EndsWith("/") Then
+        If Not folderAddress Is Nothing AndAlso Not folderAddress.TrimEnd().EndsWith("/") Then
             ' Without the slash, resolving 'sfk.xml' against a folder ending in 'valuelist' would
             ' replace that last segment instead of going inside it.
             folderAddress &= "/"
