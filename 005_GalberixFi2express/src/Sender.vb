@@ -32,7 +32,6 @@ Public Class Sender
     End Sub
 
     Public Overridable Sub WriteXml(ByVal writer As System.Xml.XmlWriter)
-        Dim er = "SDFSDF"
     End Sub
 
     ''' <summary>

@@ -76,7 +76,7 @@ Public Class Value
 
     <System.Xml.Serialization.XmlElementAttribute("fi2value_value",
      Form:=System.Xml.Schema.XmlSchemaForm.Unqualified), Fi2Element("value")> _
-    Public Property a() As ValueValue
+    Public Property ValueValue() As ValueValue
         Get
             Return Me.fi2value_valueField
         End Get
@@ -127,9 +127,9 @@ Public Class Value
         If Me.Scheme IsNot Nothing Then
             v.Scheme = DirectCast(Me.Scheme.Clone(), Scheme)
         End If
-        ' a must not be Nothing here; it starts as a new ValueValue, but setting it to Nothing
+        ' ValueValue must not be Nothing here; it starts as a new ValueValue, but setting it to Nothing
         ' makes Clone throw.
-        v.a = DirectCast(a.Clone(), ValueValue)
+        v.ValueValue = DirectCast(ValueValue.Clone(), ValueValue)
         Return v
     End Function
 
