@@ -107,8 +107,7 @@ Public MustInherit Class Messagebase
     ''' when the result is converted on return.
     ''' </summary>
     Public Shared Function Load(ByVal filename As String, ByVal objectType As Type) As Messagebase
-        Dim ret = DeserializeMessage(filename, objectType)
-        Return ret
+        Return DeserializeMessage(filename, objectType)
     End Function
 
 

@@ -75,7 +75,6 @@ Public MustInherit Class ObjectBase
                             v = readValue
                     End Select
                 End If
-                Dim b As Boolean = p.CanWrite
                 p.SetValue(Me, v, Nothing)
             End If
         Next p
@@ -290,7 +289,6 @@ Public MustInherit Class ObjectBase
                     Case "Fi2ChoiceAttribute"
                         Dim chAttr As Fi2ChoiceAttribute = DirectCast(specAttr, Fi2ChoiceAttribute)
                         attrName = chAttr.ChoiceName
-                        Dim choiceType As String = chAttr.ChoiceType
                         Dim choiceProperty As PropertyInfo = Me.GetType.GetProperty(attrName)
                         Dim p2 As Object = choiceProperty.GetValue(Me, Nothing)
                         Dim elementName2 As String = p2.ToString()
@@ -333,7 +331,7 @@ Public MustInherit Class ObjectBase
                                 elmNm = If(s.ToLower.StartsWith("fi2"), "", "fi2") + s + "_" + collAttr.ItemName
                             End If
                         Else
-                            elmNm = "" + collAttr.ItemName
+                            elmNm = collAttr.ItemName
                         End If
                         Dim val As Object = p.GetValue(Me, Nothing)
                         If val IsNot Nothing AndAlso val.GetType.GetInterface("IList") Is Nothing Then
@@ -344,7 +342,7 @@ Public MustInherit Class ObjectBase
                     Case "Fi2TextAttribute"
                         Dim txt = p.GetValue(Me, Nothing)
                         ' Text content is written only when the property is not Nothing.
-                        If txt IsNot Nothing Then writer.WriteValue(p.GetValue(Me, Nothing))
+                        If txt IsNot Nothing Then writer.WriteValue(txt)
                 End Select
 
             End If

@@ -38,7 +38,7 @@ Module modSerialization
     ''' </summary>
     Public Sub WriteOptionalStringElement(ByVal writer As XmlWriter, ByVal name As String, ByVal value As String)
         ' Write property "name" if property "value" is not null 
-        If Not value Is Nothing Then writer.WriteElementString(name, CStr(value))
+        If Not value Is Nothing Then writer.WriteElementString(name, value)
     End Sub
     ''' <summary>
     ''' The switch uses the short type name, so any type other than the four listed, such as Int64,
@@ -53,15 +53,15 @@ Module modSerialization
                 Case "Boolean"
                     ' The ReadElementContentAs calls consume the whole element and throw if the
                     ' text is not valid for that XML Schema type.
-                    Return CType(reader.ReadElementContentAsBoolean(), Boolean)
+                    Return reader.ReadElementContentAsBoolean()
                 Case "DateTime"
-                    Return CType(reader.ReadElementContentAsDateTime(), DateTime)
+                    Return reader.ReadElementContentAsDateTime()
                 Case "Decimal"
-                    Return CType(reader.ReadElementContentAsDecimal(), Decimal)
+                    Return reader.ReadElementContentAsDecimal()
                 Case "Int32"
-                    Return CType(reader.ReadElementContentAsInt(), Int32)
+                    Return reader.ReadElementContentAsInt()
                 Case Else
-                    Return CType(reader.ReadElementString(name), String)
+                    Return reader.ReadElementString(name)
             End Select
         Else
             Return Nothing
@@ -180,7 +180,7 @@ Module modSerialization
         ' Everything OK for empty names.  List of strings is ok BUT not well documented as List of strings 
         ' is OK BUT only if the parent name (the ONE NAME for the complete list) is "", empty strings.
 
-        If CBool(parentName.Length > 0) And reader.LocalName = parentName Then
+        If parentName.Length > 0 And reader.LocalName = parentName Then
             reader.Read()
         End If
         ' If the current element has another name, no items are added.
@@ -193,7 +193,7 @@ Module modSerialization
             reader.Read()
         End If
     End Sub
-    Public Sub WriteRequiredCollectionx(ByVal writer As XmlWriter, ByVal parentName As String, ByVal elementName As String, ByVal coll As IList)
+    Public Sub WriteRequiredCollection(ByVal writer As XmlWriter, ByVal parentName As String, ByVal elementName As String, ByVal coll As IList)
     End Sub
     Public Sub ReadOptionalCollection(ByVal reader As System.Xml.XmlReader, ByVal parentName As String, ByVal elementName As String, ByVal coll As System.Collections.IList)
         ' The item type is taken from the runtime type's own generic arguments. A List(Of Foo)
@@ -255,7 +255,7 @@ Module modSerialization
     ''' <param name="valuePlaceHolder">A reference to the String property where the return value from the Reader goes.</param>
     Public Sub ReadOptionalAttribute(ByVal reader As XmlReader, ByVal attributeName As String, ByRef valuePlaceHolder As String)
         ' Read attribute "attribute name" to the value in the defined parameter Strings.
-        valuePlaceHolder = CStr(reader(attributeName))
+        valuePlaceHolder = reader(attributeName)
     End Sub
 
     ''' <summary>
@@ -388,9 +388,9 @@ Module modSerialization
                 Case "Double"
                     ' ReadContentAsDouble parses XML Schema format, independent of the current
                     ' culture.
-                    Return CType(reader.ReadContentAsDouble(), Double)
+                    Return reader.ReadContentAsDouble()
                 Case Else
-                    Return CType(reader.ReadString(), String)
+                    Return reader.ReadString()
             End Select
         Else
             Return Nothing
@@ -410,7 +410,7 @@ Module modSerialization
             Dim en As String
             en = reader.ReadElementString()
             mEnum = System.Enum.Parse(elementEnum, en, True)
-            Return CType(mEnum, Long)
+            Return mEnum
         Else
             Return 0
         End If
