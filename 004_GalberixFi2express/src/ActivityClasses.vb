@@ -76,7 +76,7 @@ Public Class ObjectLink
     ''' </summary>
     <XmlElement("fi2objectlink_class", Form:=XmlSchemaForm.Unqualified)> _
     <Fi2Collection("", "class", 100)> _
-    Public Property fi2objectlink_class() As ClassCollection
+    Public Property Classes() As ClassCollection
         Get
             Return Me.fi2objectlink_classField
         End Get

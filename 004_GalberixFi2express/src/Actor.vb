@@ -12,37 +12,37 @@ Public Class Actor
     <Fi2Element("partner")> _
     Public Property ActorPartner As Partner
         Get
-            Return Me.fi2actor
+            Return Me.fi2actor_partnerField
         End Get
         Set(value As Partner)
-            Me.fi2actor = value
+            Me.fi2actor_partnerField = value
         End Set
     End Property
-    Private fi2actor As Partner
+    Private fi2actor_partnerField As Partner
 
     <XmlElement("fi2actor_role", Form:=XmlSchemaForm.Unqualified)> _
     <Fi2Collection("", "role")> _
     Public Property Roles As ClassCollection
         Get
-            Return Me.fi2roles
+            Return Me.fi2actor_roleField
         End Get
         Set(value As ClassCollection)
-            Me.fi2roles = value
+            Me.fi2actor_roleField = value
         End Set
     End Property
-    Private fi2roles As ClassCollection
+    Private fi2actor_roleField As ClassCollection
 #End Region
     Public Sub New()
-        Me.fi2roles = New ClassCollection()
-        Me.fi2actor = New Partner()
+        Me.fi2actor_roleField = New ClassCollection()
+        Me.fi2actor_partnerField = New Partner()
 
     End Sub
 
     Public Sub New(ByVal name As String)
-        ' This call must come first because fi2actor is Nothing until the parameterless
+        ' This call must come first because fi2actor_partnerField is Nothing until the parameterless
         ' constructor creates it. Setting FullName before it would throw a
         ' NullReferenceException.
         Me.New
-        Me.fi2actor.FullName = name
+        Me.fi2actor_partnerField.FullName = name
     End Sub
 End Class

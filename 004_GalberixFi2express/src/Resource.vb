@@ -101,7 +101,7 @@ Partial Public Class ResourceUsage
     ''' </summary>
     <XmlElement("fi2resource", Form:=Xml.Schema.XmlSchemaForm.Unqualified), _
     Fi2Element("", 100)> _
-    Public Property fi2resource As Resource
+    Public Property Resource As Resource
         Get
             Return fi2resourceField
         End Get
