@@ -70,9 +70,6 @@ Public Class DeliveryMessage
             'add that path to the file name
             messageFileName = lTemp & messageFileName
 
-            'create a messagefile info
-            Dim lMessageFileInfo As FileInfo = New FileInfo(messageFileName)
-
             'save the messagepackage to that file
             Save(messageFileName)
 
@@ -161,7 +158,7 @@ Public Class DeliveryMessage
 
             ' The temp message file is read when the zip is saved, so it can only be deleted
             ' after Save.
-            AddHandler lZipFile.SaveProgress, AddressOf zip1_SaveProgress
+            AddHandler lZipFile.SaveProgress, AddressOf ZipFile_SaveProgress
 
             'save the zipfile
             lZipFile.Save(packagename)
@@ -182,7 +179,7 @@ Public Class DeliveryMessage
     Public Sub UnzipPackage(ByVal packagename As String, ByVal filename As String)
 
         ' using al;lows me to save data withut taking care of disposing of memory, it is automatically done with the end of the call
-        Using zip1 As ZipFile = New ZipFile
+        Using lZipFile As ZipFile = New ZipFile
 
             'create a temp path to use
             Dim lTemp As String = Path.GetTempPath()
@@ -190,19 +187,16 @@ Public Class DeliveryMessage
             'add that path to the file name
             filename = lTemp & filename
 
-            'create a info
-            Dim First As FileInfo = New FileInfo(filename)
-
             'save
             Save(filename)
 
             'add to the file
-            zip1.AddFile(filename, "")
+            lZipFile.AddFile(filename, "")
 
-            AddHandler zip1.SaveProgress, AddressOf zip1_SaveProgress
+            AddHandler lZipFile.SaveProgress, AddressOf ZipFile_SaveProgress
 
             'save the zipfile
-            zip1.Save(packagename)
+            lZipFile.Save(packagename)
 
             'delete file
             File.Delete(filename)
@@ -211,7 +205,7 @@ Public Class DeliveryMessage
 
     End Sub
 
-    Private Sub zip1_SaveProgress(ByVal sender As Object, ByVal e As Ionic.Zip.SaveProgressEventArgs)
+    Private Sub ZipFile_SaveProgress(ByVal sender As Object, ByVal e As Ionic.Zip.SaveProgressEventArgs)
         Select Case e.EventType
                 Case Ionic.Zip.ZipProgressEventType.Saving_AfterWriteEntry
 
