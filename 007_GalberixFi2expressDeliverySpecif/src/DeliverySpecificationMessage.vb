@@ -341,24 +341,24 @@ End Class
     End Property
 
 
-    <Fi2Collection("", "attributeset", 120)> Public Property AttributeSetRefs2() As AttributeSetRefCollection
+    <Fi2Collection("", "attributeset", 120)> Public Property AttributeSetRefs() As AttributeSetRefCollection
         Get
             ' Created on first read, so the getter never returns Nothing even after the setter was
             ' given Nothing.
-            If mAttrTest Is Nothing Then
-                mAttrTest = New AttributeSetRefCollection
+            If mAttributeSetRefs Is Nothing Then
+                mAttributeSetRefs = New AttributeSetRefCollection
             End If
-            Return mAttrTest
+            Return mAttributeSetRefs
         End Get
         Set(ByVal value As AttributeSetRefCollection)
-            mAttrTest = value
+            mAttributeSetRefs = value
         End Set
     End Property
 
 
     Private mAttributeSetReferences As New AttributeSetReferenceCollection()
 
-    Private mAttrTest As New AttributeSetRefCollection()
+    Private mAttributeSetRefs As New AttributeSetRefCollection()
 
     Private mDetailing As [Class]
     ''' <summary>
@@ -442,11 +442,11 @@ End Class
         ' Replaces the collection reference the clone inherited from MemberwiseClone. Without
         ' this, adding to either deliverable's references would change both. The property read
         ' afterwards is the source's own, so the source is unaffected.
-        clonedDeliverable.AttributeSetRefs2 = New AttributeSetRefCollection
-        ' AttributeSetRefs2 is created lazily by its getter, so this test always passes.
-        If Not AttributeSetRefs2 Is Nothing Then
-            For Each ref As AttributeSetReference2 In AttributeSetRefs2
-                clonedDeliverable.AttributeSetRefs2.Add(DirectCast(ref.Clone, AttributeSetReference2))
+        clonedDeliverable.AttributeSetRefs = New AttributeSetRefCollection
+        ' AttributeSetRefs is created lazily by its getter, so this test always passes.
+        If Not AttributeSetRefs Is Nothing Then
+            For Each ref As AttributeSetReference2 In AttributeSetRefs
+                clonedDeliverable.AttributeSetRefs.Add(DirectCast(ref.Clone, AttributeSetReference2))
             Next
         End If
 
@@ -1143,24 +1143,24 @@ Public Class SchemeConstraint
             Me.Id = id
         End If
         ' The scheme receives Me.Id, so a generated GUID is shared by both.
-        mScheme = New Fi2ress.Scheme(Me.Id, name, url)
+        mScheme = New Galberix.Fi2express.Scheme(Me.Id, name, url)
     End Sub
 
     ''' <summary>
     ''' Nothing after the parameterless constructor; only the three-argument constructor creates a
     ''' scheme.
     ''' </summary>
-    Private mScheme As Fi2ress.Scheme
+    Private mScheme As Galberix.Fi2express.Scheme
     ''' <summary>
     ''' Owns the list of allowed terms used for specifing allowed attribute values.
     ''' </summary>
     ''' <value>Fi2Ress.Scheme object</value>
     ''' <returns>Fi2Ress.Scheme object</returns>
-    <Fi2Element("scheme")> Public Property Scheme() As Fi2ress.Scheme
+    <Fi2Element("scheme")> Public Property Scheme() As Galberix.Fi2express.Scheme
         Get
             Return mScheme
         End Get
-        Set(ByVal value As Fi2ress.Scheme)
+        Set(ByVal value As Galberix.Fi2express.Scheme)
             mScheme = value
         End Set
     End Property
