@@ -27,7 +27,7 @@ namespace Pelrazo.Commands
 
             try
             {
-                Test();
+                CheckSelectedRoom();
             }
             catch (Autodesk.Revit.Exceptions.OperationCanceledException)
             {
@@ -43,7 +43,7 @@ namespace Pelrazo.Commands
 
         #endregion Execute
 
-        private void Test()
+        private void CheckSelectedRoom()
         {
             Reference lReference = ACApplication.UIDocument.Selection.PickObject(ObjectType.Element, "Please select a room");
             Room lRoom = ACApplication.Document.GetElement(lReference) as Room;

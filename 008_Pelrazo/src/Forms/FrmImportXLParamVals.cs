@@ -156,10 +156,10 @@ namespace Pelrazo.Forms
 
                 // Load Parameters of 'Group Indentity Data' of room
                 List<string> paramsList = new List<string>();
-                Room room1 = ACHelper.GetAllRooms().FirstOrDefault();
+                Room firstRoom = ACHelper.GetAllRooms().FirstOrDefault();
 
-                if (room1 != null)
-                    paramsList = ACHelper.GetParametersListOfGroupIndentityData(room1);
+                if (firstRoom != null)
+                    paramsList = ACHelper.GetParametersListOfGroupIndentityData(firstRoom);
 
                 paramsList.Insert(0, "Select");
                 cmbWhereXmlParams.Items.Clear();
@@ -206,9 +206,9 @@ namespace Pelrazo.Forms
                 // Load Parameter Names of Excel Row
                 txtExcel.Text = excelPathFile;
                 List<string> paramsList = new List<string>();
-                ACExcelRowParameters excelRowParameters1 = ExcelParameters.FirstOrDefault() as ACExcelRowParameters;
+                ACExcelRowParameters firstExcelRow = ExcelParameters.FirstOrDefault();
 
-                foreach (ACExcelParameter excelParameter in excelRowParameters1)
+                foreach (ACExcelParameter excelParameter in firstExcelRow)
                     paramsList.Add(excelParameter.ParameterName);
 
                 paramsList.Sort();
@@ -287,7 +287,7 @@ namespace Pelrazo.Forms
             {
                 if (!this.IsInputsValid()) return;
 
-                ImportData1();
+                ImportData();
             }
             catch (Exception ex)
             {
@@ -295,7 +295,7 @@ namespace Pelrazo.Forms
             }
         }
 
-        private void ImportData1()
+        private void ImportData()
         {
             string whereParameterXmlSelected = this.cmbWhereXmlParams.SelectedItem.ToString();
             string whereParameterExcelSelected = this.cmbWhereExcelParams.SelectedItem.ToString();
@@ -324,10 +324,10 @@ namespace Pelrazo.Forms
                 }
             }
 
-            ImportData2(whereParameterExcelSelected, parameterToUpdateWhere, xmlParametersSelected, excelParametersSelected);
+            ImportExcelRows(whereParameterExcelSelected, parameterToUpdateWhere, xmlParametersSelected, excelParametersSelected);
         }
 
-        private void ImportData2(string whereParameterExcelSelected, ACParameterToUpdate pParameterToUpdateWhere, 
+        private void ImportExcelRows(string whereParameterExcelSelected, ACParameterToUpdate pParameterToUpdateWhere, 
             List<ACXmlParameter> pXmlParametersSelected, List<string> pExcelParametersSelected)
         {            
             ACRowsParametersToUpdate rowsParametersToUpdate = new ACRowsParametersToUpdate();

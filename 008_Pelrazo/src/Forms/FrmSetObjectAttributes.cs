@@ -72,7 +72,7 @@ namespace Pelrazo.Forms
         /// Sets up the three list view columns, shows the room count and reloads the parameters
         /// file remembered in settings, if any.
         /// </summary>
-        private void FrmUpdateValues_Load(object sender, EventArgs e)
+        private void FrmSetObjectAttributes_Load(object sender, EventArgs e)
         {
             this.lstViewCodesNames.View = System.Windows.Forms.View.Details;
             this.lstViewCodesNames.GridLines = true;
@@ -129,13 +129,13 @@ namespace Pelrazo.Forms
 
             this.txtParametersXml.Text = pXmlPathFile;
 
-            ACClasslistColloection classlistColloection = new ACClasslistColloection();
-            classlistColloection.AddACClasslistColloectionfromXmlParameters(this.XmlParameters);
-            if (classlistColloection.Count > 0)
+            ACClasslistCollection classlistCollection = new ACClasslistCollection();
+            classlistCollection.AddACClasslistCollectionfromXmlParameters(this.XmlParameters);
+            if (classlistCollection.Count > 0)
             {
                 // Binding shows each class list's DisplayString, while SelectedItem still yields
                 // the ACClasslist object used by the selection handler.
-                this.cmbClassListsXml.DataSource = classlistColloection;
+                this.cmbClassListsXml.DataSource = classlistCollection;
                 this.cmbClassListsXml.ValueMember = "ClasslistUrl"; // name of property
                 this.cmbClassListsXml.DisplayMember = "DisplayString"; // name of property
 
@@ -429,13 +429,13 @@ namespace Pelrazo.Forms
                 List<ACParameterToUpdate> pParameterToUpdateList = new List<ACParameterToUpdate>();
 
 
-                foreach (ACXmlParameter item1 in pXmlParameters)
+                foreach (ACXmlParameter xmlParameter in pXmlParameters)
                 {
                     // The column name is compared in upper case, so "Code", "code" and "CODE" all
                     // match.
-                    if (item1.TakeValueFromColumn.ToUpper() == "CODE")
+                    if (xmlParameter.TakeValueFromColumn.ToUpper() == "CODE")
                     {
-                        ACParameterToUpdate parameterToUpdate = item1.CloneAsACParameterToUpdate();
+                        ACParameterToUpdate parameterToUpdate = xmlParameter.CloneAsACParameterToUpdate();
                         parameterToUpdate.Value = pXmlListItem.ItemValue;
                         if (this.chkOnlyUse.Checked)
                         {
@@ -450,15 +450,15 @@ namespace Pelrazo.Forms
                         }
                         pParameterToUpdateList.Add(parameterToUpdate);
                     }
-                    else if (item1.TakeValueFromColumn.ToUpper() == "NAME")
+                    else if (xmlParameter.TakeValueFromColumn.ToUpper() == "NAME")
                     {
-                        ACParameterToUpdate parameterToUpdate = item1.CloneAsACParameterToUpdate();
+                        ACParameterToUpdate parameterToUpdate = xmlParameter.CloneAsACParameterToUpdate();
                         parameterToUpdate.Value = pXmlListItem.ItemDescription;
                         pParameterToUpdateList.Add(parameterToUpdate);
                     }
-                    else if (item1.TakeValueFromColumn.ToUpper() == "DESCRIPTION")
+                    else if (xmlParameter.TakeValueFromColumn.ToUpper() == "DESCRIPTION")
                     {
-                        ACParameterToUpdate parameterToUpdate = item1.CloneAsACParameterToUpdate();
+                        ACParameterToUpdate parameterToUpdate = xmlParameter.CloneAsACParameterToUpdate();
                         parameterToUpdate.Value = pXmlListItem.ItemDefinition;
                         pParameterToUpdateList.Add(parameterToUpdate);
                     }
@@ -690,7 +690,7 @@ namespace Pelrazo.Forms
             this.Name = "FrmSetObjectAttributes";
             this.Padding = new System.Windows.Forms.Padding(3);
             this.Text = "Set Object Attributes";
-            this.Load += new System.EventHandler(this.FrmUpdateValues_Load);
+            this.Load += new System.EventHandler(this.FrmSetObjectAttributes_Load);
             this.panel1.ResumeLayout(false);
             this.panel1.PerformLayout();
             this.ResumeLayout(false);

@@ -3,13 +3,13 @@ using System.Linq;
 
 namespace Pelrazo.Classes
 {
-  public class ACClasslistColloection : ObservableCollection<ACClasslist>
+  public class ACClasslistCollection : ObservableCollection<ACClasslist>
   {
-    public ACClasslistColloection()
+    public ACClasslistCollection()
     {
     }
 
-    public void AddACClasslistColloectionfromXmlParameters(ACXmlParameters pACXmlParameters)
+    public void AddACClasslistCollectionfromXmlParameters(ACXmlParameters pACXmlParameters)
     {
       var GroupedByClasslist = pACXmlParameters.XmlParametersList
                       .Where(p => (p.Category.ToUpper() == ACHelper.kCategoryUpperRooms) && p.ClassList != "" && p.TakeValueFromColumn != "")
