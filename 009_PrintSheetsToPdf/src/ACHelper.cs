@@ -1,5 +1,3 @@
-using System.IO;
-
 namespace PrintSheetsToPdf
 {
   public class ACHelper
@@ -9,7 +7,6 @@ namespace PrintSheetsToPdf
 
     public static void GetRevitFileNamesList(string path)
     {
-      string[] revitFiles = Directory.GetFiles(path, "*.rvt");
     }
   }
 }

@@ -13,13 +13,13 @@ namespace PrintSheetsToPdf
     [Journaling(JournalingMode.NoCommandData)]
     public class ACRibbon : IExternalApplication
     {
-        private const string _kRibbonNameBIMObjectApps = "Pelrazo Toolbox för Revit";
+        private const string _kRibbonName = "Pelrazo Toolbox för Revit";
 
         public Result OnStartup(UIControlledApplication pControlledApplication)
         {
             try
             {
-                pControlledApplication.CreateRibbonTab(_kRibbonNameBIMObjectApps);
+                pControlledApplication.CreateRibbonTab(_kRibbonName);
             }
             catch
             {
@@ -35,7 +35,7 @@ namespace PrintSheetsToPdf
             PushButtonData pPushButtonData = null;
             string assemblyPath = System.Reflection.Assembly.GetExecutingAssembly().Location;
 
-            RibbonPanel pRibbonPanel = pControlledApplication.CreateRibbonPanel(_kRibbonNameBIMObjectApps, ACHelper.ProjectName);
+            RibbonPanel pRibbonPanel = pControlledApplication.CreateRibbonPanel(_kRibbonName, ACHelper.ProjectName);
 
             commandName = "Print Sheets";
             pPushButtonData = new PushButtonData(

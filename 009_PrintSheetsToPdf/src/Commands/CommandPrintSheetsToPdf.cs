@@ -36,11 +36,11 @@ namespace PrintSheetsToPdf.Commands
         public Result Execute(ExternalCommandData pExternalCommandData, ref string message, ElementSet pElements)
         {
             ACApplication.ExternalCommandData = pExternalCommandData;
-            PrintsSheetsInModels();
+            PrintSheetsInModels();
             return Autodesk.Revit.UI.Result.Succeeded;
         }
 
-        private void PrintsSheetsInModels()
+        private void PrintSheetsInModels()
         {
             _ProcessDate = DateCurrentGet();
             DeleteDocumentsPdfPathFileContainsTemplate2Dor3D();
@@ -404,13 +404,12 @@ namespace PrintSheetsToPdf.Commands
 
         private string GetDocumentsPdfPathFileName()
         {
-            string filePathName = GetDocumentsPath() + GetDocumentsPdfFileName();
-            return filePathName;
+            return GetDocumentsPath() + GetDocumentsPdfFileName();
         }
 
-        public ViewSheet ViewSheetSetGet(string sheetSetName, Document Document)
+        public ViewSheet ViewSheetSetGet(string sheetSetName, Document pDocument)
         {
-            ICollection<Element> collector = new FilteredElementCollector(Document).OfClass(typeof(ViewSheet)).ToElements();
+            ICollection<Element> collector = new FilteredElementCollector(pDocument).OfClass(typeof(ViewSheet)).ToElements();
             foreach (Element item in collector)
             {
                 ViewSheet pViewSheet = item as ViewSheet;
@@ -470,8 +469,7 @@ namespace PrintSheetsToPdf.Commands
                         break;
                 }
 
-                string dateCurrent = DateTime.Now.ToString("yyyyMMdd HHmm", CultureInfo.GetCultureInfo(cultureInfoAsString));
-                return dateCurrent;
+                return DateTime.Now.ToString("yyyyMMdd HHmm", CultureInfo.GetCultureInfo(cultureInfoAsString));
             }
             catch
             {

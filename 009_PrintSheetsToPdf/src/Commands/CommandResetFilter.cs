@@ -35,8 +35,7 @@ namespace PrintSheetsToPdf.Commands
                     pTransaction.Commit();
                 }
             }
-            Result pResult = Result.Succeeded;
-            return pResult;
+            return Result.Succeeded;
         }
     }
 }
