@@ -630,9 +630,9 @@ namespace Pelrazo
             namesValues.Add(kAreaType, areaType);
             StoreDataInElement(pViewPlan, namesValues);
 
-            var namesValues2 = new NameValueCollection();
-            namesValues2.Add(kSISAreaExist, kSISAreaExistValue);
-            StoreDataInElement(pAreaPlanLevel, namesValues2);
+            var levelNamesValues = new NameValueCollection();
+            levelNamesValues.Add(kSISAreaExist, kSISAreaExistValue);
+            StoreDataInElement(pAreaPlanLevel, levelNamesValues);
             if (ProgressDialogInfo != null && FrmProgressBar != null)
             {
                 FrmProgressBar.CheckBoxCreateAreasOnRooms.Checked = true;

@@ -17,8 +17,8 @@ namespace Pelrazo
         public ACRoomInfo(Room pRoom)
         {
             Room = pRoom;
-            var departmenVarameter = pRoom.get_Parameter(BuiltInParameter.ROOM_DEPARTMENT);
-            Department = departmenVarameter.AsString();
+            var departmentParameter = pRoom.get_Parameter(BuiltInParameter.ROOM_DEPARTMENT);
+            Department = departmentParameter.AsString();
             IsShaftRoom = pRoom.Name.StartsWith("SCHAKT");
         }
 

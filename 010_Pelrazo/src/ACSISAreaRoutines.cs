@@ -438,7 +438,7 @@ namespace Pelrazo
             XYZ columnLocation = (pFamilyInstance.Location as LocationPoint).Point;
             columnLocation = columnLocation.UpdateZGetPoint(height);
 
-            List<ACCurve> columnCurvesForCheckingConnectedWallType = GetRectangulatColumnCurvesOnEdgesWithExtraLength(pACCurvesListOfColumnsOnEdges);
+            List<ACCurve> columnCurvesForCheckingConnectedWallType = GetRectangularColumnCurvesOnEdgesWithExtraLength(pACCurvesListOfColumnsOnEdges);
 
             ACWallTypeAndCurve wallTypeAndCurve = GetConnectedWallTypeAndCurve(pWallInfosList, columnCurvesForCheckingConnectedWallType, height);
 
@@ -594,7 +594,7 @@ namespace Pelrazo
                     return;
                 }
 
-                drawCurve(curve, pAreaPlan, pSketchPlane);
+                DrawCurve(curve, pAreaPlan, pSketchPlane);
                 index++;
             }
             ACHelper.FrmProgressBar.CheckBoxAddCurvesToModel.Checked = true;
@@ -642,7 +642,7 @@ namespace Pelrazo
             return min;
         }
 
-        private List<ACCurve> GetRectangulatColumnCurvesOnEdgesWithExtraLength(List<ACCurve> pACCurvesListOfColumn)
+        private List<ACCurve> GetRectangularColumnCurvesOnEdgesWithExtraLength(List<ACCurve> pACCurvesListOfColumn)
         {
             List<ACCurve> pACCurvesListOfColumnOnEdges = new List<ACCurve>();
             double extendLengthByFactorOf = 0.16404199475065617; //50 mm
@@ -751,7 +751,7 @@ namespace Pelrazo
         /// <summary>
         /// Creates an area boundary line for the curve in the view plan and stores the area type in it.
         /// </summary>
-        private ModelCurve drawCurve(Curve pCurve, ViewPlan pViewPlan, SketchPlane pSketchPlane)
+        private ModelCurve DrawCurve(Curve pCurve, ViewPlan pViewPlan, SketchPlane pSketchPlane)
         {
             if (pCurve == null)
             {
@@ -905,17 +905,17 @@ namespace Pelrazo
                     double wallAngle = startPoint.AngleInRadiansTo(endPoint);
                     double wallDepth = pWall.Width;
 
-                    foreach (var wallChildElement in wallChildrensIds)
+                    foreach (var wallChildId in wallChildrensIds)
                     {
-                        Element wallChildElement1 = pDocument.GetElement(wallChildElement);
-                        if (wallChildElement1 is FamilyInstance)
+                        Element wallChildElement = pDocument.GetElement(wallChildId);
+                        if (wallChildElement is FamilyInstance)
                         {
-                            FamilyInstance familyInstance = wallChildElement1 as FamilyInstance;
+                            FamilyInstance familyInstance = wallChildElement as FamilyInstance;
                             string categoryName = familyInstance.Category.Name;
                             if (categoryName == "Doors" || categoryName == "Windows")
                             {
                                 ACOpening opening = GetOpeningDimensions(familyInstance, wallAngle, wallDepth);
-                                opening.isDoor = categoryName == "Doors" ? true : false;
+                                opening.isDoor = categoryName == "Doors";
                                 openingsList.Add(opening);
                             }
                         }

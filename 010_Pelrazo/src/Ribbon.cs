@@ -12,30 +12,30 @@ namespace Pelrazo
     [Autodesk.Revit.Attributes.Journaling(Autodesk.Revit.Attributes.JournalingMode.NoCommandData)]
     public class Ribbon : IExternalApplication
     {
-        const string _kRibbonNameBIMObjectApps = "Pelrazo Toolbox för Revit";
+        const string _kRibbonName = "Pelrazo Toolbox för Revit";
 
         public Result OnStartup(UIControlledApplication pControlledApplication)
         {
             // can throw an exception on the older product.
             try
             {
-                pControlledApplication.CreateRibbonTab(_kRibbonNameBIMObjectApps);
+                pControlledApplication.CreateRibbonTab(_kRibbonName);
             }
             catch
             {
             }
 
-            AddSTOCommands(pControlledApplication);
+            AddCommands(pControlledApplication);
             return Result.Succeeded;
         }
 
-        private void AddSTOCommands(UIControlledApplication pControlledApplication)
+        private void AddCommands(UIControlledApplication pControlledApplication)
         {
             String commandName = "";
             RibbonPanel ribbonPanel = null;
             PushButtonData pushButtonData = null;
             String dllLocationPath = System.Reflection.Assembly.GetExecutingAssembly().Location;
-            ribbonPanel = pControlledApplication.CreateRibbonPanel(_kRibbonNameBIMObjectApps, ACHelper.ProjectName);
+            ribbonPanel = pControlledApplication.CreateRibbonPanel(_kRibbonName, ACHelper.ProjectName);
 
             //SIS Area - BRA
             commandName = "SIS Area - BRA";
