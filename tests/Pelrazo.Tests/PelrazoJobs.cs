@@ -215,7 +215,7 @@ namespace Pelrazo.Tests
             InTransaction(doc, () =>
             {
                 new ACParametersCreator().CreateRoomsParameters(classParameters);
-                new ACParametersUpdater().UpdateParamters(update, new System.Collections.Generic.List<Room> { selected });
+                new ACParametersUpdater().UpdateParameters(update, new System.Collections.Generic.List<Room> { selected });
             });
 
             Assert.Equal("01.20", selected.LookupParameter("Rumstyp").AsString());

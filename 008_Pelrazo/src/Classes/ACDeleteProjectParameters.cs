@@ -13,7 +13,7 @@ namespace Pelrazo.Classes
     private List<ACXmlParameter> FloorsProjectParametersToDelete { get; set; }
     public List<ACParameter> RoomParametersListToUpdate { get; set; }
     public List<ACParameter> FloorParametersListToUpdate { get; set; }
-    public List<ACParameter> PropertyAndBuidingProjectParametersListToUpdate { get; set; }
+    public List<ACParameter> PropertyAndBuildingProjectParametersListToUpdate { get; set; }
 
     public ACXmlParameters XmlParameters { get => _XmlParameters; set => _XmlParameters = value; }
 
@@ -24,7 +24,7 @@ namespace Pelrazo.Classes
       FloorsProjectParametersToDelete = new List<ACXmlParameter>();
       RoomParametersListToUpdate = new List<ACParameter>();
       FloorParametersListToUpdate = new List<ACParameter>();
-      PropertyAndBuidingProjectParametersListToUpdate = new List<ACParameter>();
+      PropertyAndBuildingProjectParametersListToUpdate = new List<ACParameter>();
 
       XmlParameters = pXmlParameters;
     }
@@ -42,7 +42,7 @@ namespace Pelrazo.Classes
       using (Transaction transaction = new Transaction(ACApplication.Document, "Update params"))
       {
         transaction.Start();
-        UpdatePropertyAndBuidingProjectParametersValues();
+        UpdatePropertyAndBuildingProjectParametersValues();
         UpdateRoomProjectParametersValues();
         UpdateFloorProjectParametersValues();
         transaction.Commit();
@@ -109,7 +109,7 @@ namespace Pelrazo.Classes
         if (buildingParameterB.IsShared) continue;
 
         var ACParameter = new ACParameter() { Element = projectInfo, Category = ACHelper.kCategoryUpperProjectInformation, Name = parameterTitle, Value = buildingParameterB.AsString() };
-        PropertyAndBuidingProjectParametersListToUpdate.Add(ACParameter);
+        PropertyAndBuildingProjectParametersListToUpdate.Add(ACParameter);
       }
     }
 
@@ -167,11 +167,11 @@ namespace Pelrazo.Classes
       }
     }
 
-    private void UpdatePropertyAndBuidingProjectParametersValues()
+    private void UpdatePropertyAndBuildingProjectParametersValues()
     {
-      if (PropertyAndBuidingProjectParametersListToUpdate.Count == 0)
+      if (PropertyAndBuildingProjectParametersListToUpdate.Count == 0)
         return;
-      foreach (var ACParameter in PropertyAndBuidingProjectParametersListToUpdate)
+      foreach (var ACParameter in PropertyAndBuildingProjectParametersListToUpdate)
       {
         UpdateParameter(ACParameter);
       }

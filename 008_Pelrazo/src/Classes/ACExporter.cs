@@ -37,7 +37,7 @@ namespace Pelrazo.Classes
         private ACProperty GetPropertyInfo()
         {
             ACParametersManager paramManager = new ACParametersManager(ACApplication.UIDocument);
-            List<ACXmlParameter> propertyParameters = ACHelper.GetPropertyParamtersList(XmlParameters);
+            List<ACXmlParameter> propertyParameters = ACHelper.GetPropertyParametersList(XmlParameters);
              
             var property = new ACProperty(); 
 
@@ -72,7 +72,7 @@ namespace Pelrazo.Classes
         private List<ACStructure> GetStructuresInfo()
         {
             ACParametersManager paramManager = new ACParametersManager(ACApplication.UIDocument);
-            List<ACXmlParameter> buildingParameters = ACHelper.GetBuildingParamtersList(XmlParameters);
+            List<ACXmlParameter> buildingParameters = ACHelper.GetBuildingParametersList(XmlParameters);
 
             var acBuilding = new ACStructure(); 
             foreach (ACXmlParameter propParameter in buildingParameters)
@@ -109,7 +109,7 @@ namespace Pelrazo.Classes
             List<ACFloor> floorsList = new List<ACFloor>();
             if (LevelsListSelected.Count <= 0) { return floorsList; }
 
-            List<ACXmlParameter> floorParameters = ACHelper.GetFloorParamtersList(XmlParameters);
+            List<ACXmlParameter> floorParameters = ACHelper.GetFloorParametersList(XmlParameters);
             List<ViewPlan> docViewPlans = ACHelper.GetAllViewPlans(ACApplication.Document);
 
             foreach (Level level in LevelsListSelected)

@@ -76,7 +76,7 @@ namespace Pelrazo.Classes
                 Structure ItemStructure = new Structure() { IdAttribute = acStructure.IdRevit };
                 ViewItem ViewItemStructure = ViewItemProperty.ViewItems.Add(ItemStructure);
 
-                Structure XMLStructureData = GetXMLStructuereInfo(acStructure);
+                Structure XMLStructureData = GetXMLStructureInfo(acStructure);
                 Messagedata.DataList.Structures.Add(XMLStructureData);
 
 
@@ -186,18 +186,18 @@ namespace Pelrazo.Classes
 
 
 
-            List<ACXmlParameter> ParamterList = ACHelper.GetReferenceParamtersList(pXmlParameters);
+            List<ACXmlParameter> ParameterList = ACHelper.GetReferenceParametersList(pXmlParameters);
 
-            foreach (ACXmlParameter XmlParamtersReference in ParamterList)
+            foreach (ACXmlParameter XmlParametersReference in ParameterList)
             {
-                ACParameterInfo ProjectParameterinfo = new ACParameterInfo() { ParameterName = XmlParamtersReference.Title };
+                ACParameterInfo ProjectParameterinfo = new ACParameterInfo() { ParameterName = XmlParametersReference.Title };
 
 
                 ParameterManager.UpdateParameterValueOfProjectInfoFromModel(ProjectParameterinfo);
 
                 Value Reference = new Value(ProjectParameterinfo.ParameterName, ProjectParameterinfo.ParameterValue, null, null, null);
                 Reference.Scheme = new Scheme();
-                Reference.Scheme.Url = XmlParamtersReference.ValueList; // de keuze...
+                Reference.Scheme.Url = XmlParametersReference.ValueList; // de keuze...
 
 
                 sender.References.Add(Reference);
@@ -213,18 +213,18 @@ namespace Pelrazo.Classes
         {
 
 
-            ACXmlParameter ParamterVerb = ACHelper.GetMessageTypeVerbParamter(pXmlParameters);
-            ACXmlParameter ParamterNoun = ACHelper.GetMessageTypeNounParamter(pXmlParameters);
+            ACXmlParameter ParameterVerb = ACHelper.GetMessageTypeVerbParameter(pXmlParameters);
+            ACXmlParameter ParameterNoun = ACHelper.GetMessageTypeNounParameter(pXmlParameters);
 
 
 
 
-            string verbName = ParamterVerb == null ? "" : ParamterVerb.Title;
-            string nounName = ParamterNoun == null ? "" : ParamterNoun.Title;
+            string verbName = ParameterVerb == null ? "" : ParameterVerb.Title;
+            string nounName = ParameterNoun == null ? "" : ParameterNoun.Title;
 
 
-            string verbSchemeId = ParamterVerb == null ? "" : Path.GetFileNameWithoutExtension(ParamterVerb.ClassList);
-            string nounSchemeId = ParamterNoun == null ? "" : Path.GetFileNameWithoutExtension(ParamterNoun.ClassList);
+            string verbSchemeId = ParameterVerb == null ? "" : Path.GetFileNameWithoutExtension(ParameterVerb.ClassList);
+            string nounSchemeId = ParameterNoun == null ? "" : Path.GetFileNameWithoutExtension(ParameterNoun.ClassList);
 
 
 
@@ -305,7 +305,7 @@ namespace Pelrazo.Classes
 
 
         // Make the structure Xml infoncode..
-        private Structure GetXMLStructuereInfo(ACStructure pStructure)
+        private Structure GetXMLStructureInfo(ACStructure pStructure)
         {
 
 

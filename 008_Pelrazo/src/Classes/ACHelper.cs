@@ -483,63 +483,63 @@ namespace Pelrazo.Classes
 			}
 		}
 
-		public static List<ACXmlParameter> GetProjectInfoAllParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetProjectInfoAllParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> projectInfoList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation).ToList();
 			
 			return projectInfoList;
 		}
 
-		public static List<ACXmlParameter> GetManagementParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetManagementParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && p.TitleType.ToUpper().StartsWith("MANAGEMENT")).ToList();
 			return parameterList;
 		}
 		
-		public static List<ACXmlParameter> GetBuildingParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetBuildingParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && p.TitleType.ToUpper().StartsWith("BUILDING")).ToList();
 			return parameterList;
 		}
 
-		public static ACXmlParameter GetBuildingGUIDParamter(ACXmlParameters pXmlParameters)
+		public static ACXmlParameter GetBuildingGUIDParameter(ACXmlParameters pXmlParameters)
 		{
 			ACXmlParameter parameter = pXmlParameters.XmlParametersList.SingleOrDefault(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && p.TitleType.ToUpper().StartsWith("BUILDING") && p.TitleType.ToUpper().EndsWith(kTitleTypeGUIDUpper) );
 			return parameter;
 		}
 		
-		public static List<ACXmlParameter> GetPropertyAndBuildingParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetPropertyAndBuildingParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && (p.TitleType.ToUpper().StartsWith("PROPERTY") || p.TitleType.ToUpper().StartsWith("BUILDING"))).ToList();
 			return parameterList;
 		}
 
-		public static List<ACXmlParameter> GetPropertyParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetPropertyParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && p.TitleType.ToUpper().StartsWith("PROPERTY")).ToList();
 			return parameterList;
 		}
 		
-		public static ACXmlParameter GetPropertyGUIDParamter(ACXmlParameters pXmlParameters)
+		public static ACXmlParameter GetPropertyGUIDParameter(ACXmlParameters pXmlParameters)
 		{
 			ACXmlParameter parameter = pXmlParameters.XmlParametersList.SingleOrDefault(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && p.TitleType.ToUpper().StartsWith("PROPERTY") && p.TitleType.ToUpper().EndsWith(kTitleTypeGUIDUpper) );
 			return parameter;
 		}
 
-		public static List<ACXmlParameter> GetReferenceParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetReferenceParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && (p.TitleType.ToUpper() == kTitleTypeUpperReference) ).ToList();
 			return parameterList;
 		}
 
-		public static ACXmlParameter GetMessageTypeVerbParamter(ACXmlParameters pXmlParameters)
+		public static ACXmlParameter GetMessageTypeVerbParameter(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && (p.TitleType.ToUpper() == kTitleTypeUpperMessageTypeVerb) ).ToList();
 			ACXmlParameter parameter = parameterList.FirstOrDefault();
 			return parameter;
 		}
 		
-		public static ACXmlParameter GetMessageTypeNounParamter(ACXmlParameters pXmlParameters)
+		public static ACXmlParameter GetMessageTypeNounParameter(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> parameterList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperProjectInformation && (p.TitleType.ToUpper() == kTitleTypeUpperMessageTypeNoun) ).ToList();
 			ACXmlParameter parameter = parameterList.FirstOrDefault();
@@ -547,14 +547,14 @@ namespace Pelrazo.Classes
 		}
 
 		
-		public static List<ACXmlParameter> GetFloorParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetFloorParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> floorList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperFloorPlans).ToList();
 			
 			return floorList;
 		}
 
-		public static List<ACXmlParameter> GetRoomParamtersList(ACXmlParameters pXmlParameters)
+		public static List<ACXmlParameter> GetRoomParametersList(ACXmlParameters pXmlParameters)
 		{
 			List<ACXmlParameter> roomList = pXmlParameters.XmlParametersList.Where(p=>p.Category.ToUpper() == kCategoryUpperRooms).ToList();
 			
@@ -606,7 +606,7 @@ namespace Pelrazo.Classes
 			return parameterNameList;
 		}
 		
-		public static List<string> GetParametersListOfGroupIndentityData(Element pElement)
+		public static List<string> GetParametersListOfGroupIdentityData(Element pElement)
 		{
 			List<string> parameterNameList = new List<string>();
 			

@@ -129,8 +129,8 @@ namespace Pelrazo.Classes
                 return aPelrazoRoomList;
             }
 
-            List<ACXmlParameter> aParamterList = ACHelper.GetRoomParamtersList(pXmlParameters);
-            ACXmlParameter aParamFirstRoom = aParamterList.Where(p => p.ClassList != "").FirstOrDefault();
+            List<ACXmlParameter> aParameterList = ACHelper.GetRoomParametersList(pXmlParameters);
+            ACXmlParameter aParamFirstRoom = aParameterList.Where(p => p.ClassList != "").FirstOrDefault();
             string urlClassList = aParamFirstRoom == null ? "" : aParamFirstRoom.ClassList;
 
             Transaction transGetParameters = new Transaction(ACApplication.Document, "Get Parameters");
@@ -153,7 +153,7 @@ namespace Pelrazo.Classes
                         aPelrazoRoom.PerimeterInMM = (decimal)room.Perimeter.FeetToMillimeter();
                         aPelrazoRoom.ClassListUrl = urlClassList;
 
-                        foreach (ACXmlParameter aParameter in aParamterList)
+                        foreach (ACXmlParameter aParameter in aParameterList)
                         {
                             string titleType = aParameter.TitleType.ToUpper();
                             if (titleType == ACHelper.kTitleTypeUpperAreaBRA)
@@ -241,7 +241,7 @@ namespace Pelrazo.Classes
                                     aPelrazoRoom.OtherParametersList.Add(aOtherParameter);
                                 }
                             }
-                        }//foreach (ACXmlParameter aParameter in aParamterList)
+                        }//foreach (ACXmlParameter aParameter in aParameterList)
 
                         bool isToExport = false;
                         if (isOnlyExportRoomWithGUID)

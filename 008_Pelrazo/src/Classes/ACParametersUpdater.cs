@@ -12,7 +12,7 @@ namespace Pelrazo.Classes
         {
         }
 
-        public void UpdateParamters( List<ACParameterToUpdate> pParametersToUpdateList, List<Room> pRoomsList )
+        public void UpdateParameters( List<ACParameterToUpdate> pParametersToUpdateList, List<Room> pRoomsList )
         {
             List<ACParameterToUpdate> parameterToUpdateForRooms = this.GetParametersOf( ACHelper.kCategoryUpperRooms, pParametersToUpdateList );
 
@@ -63,7 +63,7 @@ namespace Pelrazo.Classes
 
             if (isRequiredForProperty)
             {
-                ACXmlParameter xp = ACHelper.GetPropertyGUIDParamter(pXmlParametersList);
+                ACXmlParameter xp = ACHelper.GetPropertyGUIDParameter(pXmlParametersList);
                 if (xp != null)
                 {
                     ProjectInfo projectInfo = ACApplication.Document.ProjectInformation;
@@ -72,7 +72,7 @@ namespace Pelrazo.Classes
             }
             if (isRequiredForBuilding)
             {
-                ACXmlParameter xp = ACHelper.GetBuildingGUIDParamter(pXmlParametersList);
+                ACXmlParameter xp = ACHelper.GetBuildingGUIDParameter(pXmlParametersList);
                 if (xp != null)
                 {
                     ProjectInfo projectInfo = ACApplication.Document.ProjectInformation;

@@ -18,7 +18,7 @@ namespace Pelrazo.Classes
              
         }
 
-        public void UpdateParamters(ACRowsParametersToUpdate pRowsParametersToUpdate )
+        public void UpdateParameters(ACRowsParametersToUpdate pRowsParametersToUpdate )
         {
             this.ParametersUpdatedCount = 0;
 

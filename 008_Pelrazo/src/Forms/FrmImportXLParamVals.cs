@@ -154,12 +154,12 @@ namespace Pelrazo.Forms
                 lbl.Location = new System.Drawing.Point(startPointX, startPointY);
                 pnlParameters.Controls.Add(lbl);
 
-                // Load Parameters of 'Group Indentity Data' of room
+                // Load Parameters of 'Group Identity Data' of room
                 List<string> paramsList = new List<string>();
                 Room firstRoom = ACHelper.GetAllRooms().FirstOrDefault();
 
                 if (firstRoom != null)
-                    paramsList = ACHelper.GetParametersListOfGroupIndentityData(firstRoom);
+                    paramsList = ACHelper.GetParametersListOfGroupIdentityData(firstRoom);
 
                 paramsList.Insert(0, "Select");
                 cmbWhereXmlParams.Items.Clear();
@@ -520,7 +520,7 @@ namespace Pelrazo.Forms
                 creator.CreateParameters(XmlParameters, true);
 
                 var updater = new ACParametersUpdaterRowWise();
-                updater.UpdateParamters(pRowsParametersToUpdate);
+                updater.UpdateParameters(pRowsParametersToUpdate);
                 parametersUpdatedCount = updater.ParametersUpdatedCount;
 
                 transaction.Commit();

@@ -487,7 +487,7 @@ namespace Pelrazo.Forms
                 creator.CreateRoomsParameters(pXmlParameters);
                 
                 ACParametersUpdater updater = new ACParametersUpdater();
-                updater.UpdateParamters(pParametersToUpdateList, this.RoomsSelected);
+                updater.UpdateParameters(pParametersToUpdateList, this.RoomsSelected);
 
                 trans.Commit();
             }
