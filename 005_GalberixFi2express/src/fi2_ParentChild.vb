@@ -119,9 +119,9 @@ Public Class ParentObjectCollection
     ''' Returns the new object so callers can add classes or further ids.
     ''' </summary>
     Public Overloads Function Add(ByVal itemType As String, ByVal id As String) As ParentObject
-        Dim mBase As New ParentObject(itemType, id)
-        MyBase.Add(mBase)
-        Return mBase
+        Dim newParent As New ParentObject(itemType, id)
+        MyBase.Add(newParent)
+        Return newParent
     End Function
 
 End Class
@@ -233,9 +233,9 @@ Public Class ChildObjectCollection
     ''' Returns the new object so callers can add classes or further ids.
     ''' </summary>
     Public Overloads Function Add(ByVal itemType As String, ByVal id As String) As ChildObject
-        Dim mItem As New Galberix.Fi2express.ChildObject(itemType, id)
-        MyBase.Add(mItem)
-        Return mItem
+        Dim newChild As New Galberix.Fi2express.ChildObject(itemType, id)
+        MyBase.Add(newChild)
+        Return newChild
     End Function
 
 
