@@ -18,8 +18,8 @@ namespace Pelrazo
         {
 
             FailureHandlingOptions OpFailure = pTransaction.GetFailureHandlingOptions();
-            ACFailureHandler failpproce = new ACFailureHandler();
-            OpFailure.SetFailuresPreprocessor(failpproce);
+            ACFailureHandler failuresPreprocessor = new ACFailureHandler();
+            OpFailure.SetFailuresPreprocessor(failuresPreprocessor);
             OpFailure.SetClearAfterRollback(true);
             pTransaction.SetFailureHandlingOptions(OpFailure);
 

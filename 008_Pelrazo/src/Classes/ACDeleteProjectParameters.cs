@@ -103,13 +103,13 @@ namespace Pelrazo.Classes
       foreach (var xmlParameter in PropertyAndBuildingsProjectParametersToDelete)
       {
         var parameterTitle = xmlParameter.Title;
-        var buildingParameterB = ACVersionHandler.GetParameterUsingName(projectInfo, parameterTitle);
-        if (buildingParameterB is null) continue;
-        if (buildingParameterB.IsReadOnly) continue;
-        if (buildingParameterB.IsShared) continue;
+        var buildingParameter = ACVersionHandler.GetParameterUsingName(projectInfo, parameterTitle);
+        if (buildingParameter is null) continue;
+        if (buildingParameter.IsReadOnly) continue;
+        if (buildingParameter.IsShared) continue;
 
-        var ACParameter = new ACParameter() { Element = projectInfo, Category = ACHelper.kCategoryUpperProjectInformation, Name = parameterTitle, Value = buildingParameterB.AsString() };
-        PropertyAndBuildingProjectParametersListToUpdate.Add(ACParameter);
+        var acParameter = new ACParameter() { Element = projectInfo, Category = ACHelper.kCategoryUpperProjectInformation, Name = parameterTitle, Value = buildingParameter.AsString() };
+        PropertyAndBuildingProjectParametersListToUpdate.Add(acParameter);
       }
     }
 
@@ -124,13 +124,13 @@ namespace Pelrazo.Classes
         foreach (var xmlParameter in RoomsProjectParametersToDelete)
         {
           var parameterTitle = xmlParameter.Title;
-          var roomParameterB = ACVersionHandler.GetParameterUsingName(room, parameterTitle);
-          if (roomParameterB is null) continue;
-          if (roomParameterB.IsReadOnly) continue;
-          if (roomParameterB.IsShared) continue;
+          var roomParameter = ACVersionHandler.GetParameterUsingName(room, parameterTitle);
+          if (roomParameter is null) continue;
+          if (roomParameter.IsReadOnly) continue;
+          if (roomParameter.IsShared) continue;
 
-          var ACParameter = new ACParameter() { Element = room, Category = ACHelper.kCategoryUpperRooms, Name = parameterTitle, Value = roomParameterB.AsString() };
-          RoomParametersListToUpdate.Add(ACParameter);
+          var acParameter = new ACParameter() { Element = room, Category = ACHelper.kCategoryUpperRooms, Name = parameterTitle, Value = roomParameter.AsString() };
+          RoomParametersListToUpdate.Add(acParameter);
         }
       }
     }
@@ -145,13 +145,13 @@ namespace Pelrazo.Classes
         foreach (var xmlParameter in FloorsProjectParametersToDelete)
         {
           var parameterTitle = xmlParameter.Title;
-          var floorParameterB = ACVersionHandler.GetParameterUsingName(floor, parameterTitle);
-          if (floorParameterB is null) continue;
-          if (floorParameterB.IsReadOnly) continue;
-          if (floorParameterB.IsShared) continue;
+          var floorParameter = ACVersionHandler.GetParameterUsingName(floor, parameterTitle);
+          if (floorParameter is null) continue;
+          if (floorParameter.IsReadOnly) continue;
+          if (floorParameter.IsShared) continue;
 
-          var ACParameter = new ACParameter() { Element = floor, Category = ACHelper.kCategoryUpperFloorPlans, Name = parameterTitle, Value = floorParameterB.AsString() };
-          FloorParametersListToUpdate.Add(ACParameter);
+          var acParameter = new ACParameter() { Element = floor, Category = ACHelper.kCategoryUpperFloorPlans, Name = parameterTitle, Value = floorParameter.AsString() };
+          FloorParametersListToUpdate.Add(acParameter);
         }
       }
     }

@@ -478,8 +478,8 @@ namespace Pelrazo.Classes
 
 
 
-            Class space_class1 = new Class(pRoom.TakeValueFromColumnCode, null, null) { Scheme = new Scheme(null, null, pRoom.ClassListUrl) };
-            space.Classes.Add(space_class1);
+            Class spaceClass = new Class(pRoom.TakeValueFromColumnCode, null, null) { Scheme = new Scheme(null, null, pRoom.ClassListUrl) };
+            space.Classes.Add(spaceClass);
 
             Class space_usage = new Class(pRoom.TakeValueFromColumnCode, null, null) { Scheme = new Scheme(null, null, pRoom.ClassListUrl) };
             space.Usage = space_usage;

@@ -646,14 +646,14 @@ namespace Pelrazo.Classes
 
 		public static ACXmlParameters DeserializeFromXmlForXmlParameters(string xmlPathFile)
 		{
-			ACXmlParameters pXmlParaneters = null;
+			ACXmlParameters pXmlParameters = null;
 
 			try
 			{
 				using (FileStream fStream = new FileStream(xmlPathFile, FileMode.Open, FileAccess.Read))
 				{
 					XmlSerializer reader = new XmlSerializer(typeof(ACXmlParameters));
-					pXmlParaneters = (ACXmlParameters)reader.Deserialize(fStream);
+					pXmlParameters = (ACXmlParameters)reader.Deserialize(fStream);
 					fStream.Close();
 				}
 			}
@@ -661,7 +661,7 @@ namespace Pelrazo.Classes
 			{
 			}
 			
-			return pXmlParaneters;
+			return pXmlParameters;
 		}
 	}
 }

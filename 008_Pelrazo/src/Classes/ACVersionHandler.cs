@@ -69,9 +69,7 @@ namespace Pelrazo.Classes
             string pVersionNumber = ACApplication.Application.VersionNumber;
             int iVersionNumber = Convert.ToInt32(pVersionNumber);
 
-            bool rReturn = (iVersionNumber <= 2014);
-
-            return (rReturn);
+            return iVersionNumber <= 2014;
         }
 
         /// <summary>
@@ -83,9 +81,7 @@ namespace Pelrazo.Classes
             string pVersionNumber = ACApplication.Application.VersionNumber;
             int iVersionNumber = Convert.ToInt32(pVersionNumber);
 
-            bool rReturn = (iVersionNumber <= 2015);
-
-            return (rReturn);
+            return iVersionNumber <= 2015;
         }
 
         #endregion Private Methods
@@ -104,11 +100,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToGetLevel() == true)
             {
                 object pObject = CompilerResultsToGetLevel.CompiledAssembly.CreateInstance("Pelrazo.ACGetLevel");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("GetLevel");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetLevel");
 
                 object[] parameters = new object[] { pElement };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.Level);
             }
@@ -214,11 +210,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToGetEndPoint() == true)
             {
                 object pObject = CompilerResultsToGetEndPoint.CompiledAssembly.CreateInstance("Pelrazo.ACGetEndPoint");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("GetEndPoint");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetEndPoint");
 
                 object[] parameters = new object[] { pCurve, index };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.XYZ);
             }
@@ -315,11 +311,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToCreateBoundLine() == true)
             {
                 object pObject = CompilerResultsToGetBoundLine.CompiledAssembly.CreateInstance("Pelrazo.ACCreateBoundLine");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("CreateBoundLine");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("CreateBoundLine");
 
                 object[] parameters = new object[] { pStartPoint, pEndPoint, ACApplication.Application };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.Line);
             }
@@ -417,11 +413,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToCreateArc() == true)
             {
                 object pObject = CompilerResultsToGetArc.CompiledAssembly.CreateInstance("Pelrazo.ACCreateArc");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("CreateArc");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("CreateArc");
 
                 object[] parameters = new object[] { pStartPoint, pEndPoint, pMidPointOfArc, ACApplication.Application };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.Arc);
             }
@@ -518,11 +514,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToGetTransformedGeometry() == true)
             {
                 object pObject = CompilerResultsToGetTransformedGeometry.CompiledAssembly.CreateInstance("Pelrazo.ACGetTransformedGeometry");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("GetTransformedGeometry");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetTransformedGeometry");
 
                 object[] parameters = new object[] { pLocationPoint, pGeometryElement };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.GeometryElement);
             }
@@ -627,11 +623,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToGetParameterUsingName() == true)
             {
                 object pObject = CompilerResultsToGetParameterUsingName.CompiledAssembly.CreateInstance("Pelrazo.ACGetParameterUsingName");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("GetParameterUsingName");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetParameterUsingName");
 
                 object[] parameters = new object[] { pElement, parameterName };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.Parameter);
             }
@@ -735,11 +731,11 @@ namespace Pelrazo.Classes
             if (GetCompilerResultsToCreateDefinition() == true)
             {
                 object pObject = CompilerResultsToCreateDefinition.CompiledAssembly.CreateInstance("Pelrazo.ACCreateDefinition");
-                MethodInfo pMethdInfo = pObject.GetType().GetMethod("CreateDefinition");
+                MethodInfo pMethodInfo = pObject.GetType().GetMethod("CreateDefinition");
 
                 object[] parameters = new object[] { pDefinitionGroupParameters, pParameterInfo.ParameterName, pParameterInfo.ParameterType };
 
-                object rValue = pMethdInfo.Invoke(pObject, parameters);
+                object rValue = pMethodInfo.Invoke(pObject, parameters);
 
                 return (rValue as Autodesk.Revit.DB.Definition);
             }

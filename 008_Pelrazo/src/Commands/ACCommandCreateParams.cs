@@ -59,15 +59,15 @@ namespace Pelrazo.Commands
                 return;
             }
 
-            using (Transaction trans_ = new Transaction(ACApplication.Document, "Create params"))
+            using (Transaction transaction = new Transaction(ACApplication.Document, "Create params"))
             {
-                trans_.Start();
+                transaction.Start();
 
                 ACParametersCreator wACParametersCreator = new ACParametersCreator();
                 
                 wACParametersCreator.CreateParameters(wAcXmlParameters, false);
 
-                trans_.Commit();
+                transaction.Commit();
             }
 
             if (wAcXmlParameters.XmlParametersList.Count > 0)

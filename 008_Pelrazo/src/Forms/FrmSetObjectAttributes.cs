@@ -27,7 +27,7 @@ namespace Pelrazo.Forms
     {
         private System.Windows.Forms.Panel panel1;
         private System.Windows.Forms.Label lblClasslistData;
-        private System.Windows.Forms.Label lblParaetersXml;
+        private System.Windows.Forms.Label lblParametersXml;
         private System.Windows.Forms.TextBox txtParametersXml;
         private System.Windows.Forms.Button btnBrowse;
         private System.Windows.Forms.ComboBox cmbClassListsXml;
@@ -511,7 +511,7 @@ namespace Pelrazo.Forms
             this.lstViewCodesNames = new System.Windows.Forms.ListView();
             this.btnCancel = new System.Windows.Forms.Button();
             this.btnUpdate = new System.Windows.Forms.Button();
-            this.lblParaetersXml = new System.Windows.Forms.Label();
+            this.lblParametersXml = new System.Windows.Forms.Label();
             this.txtParametersXml = new System.Windows.Forms.TextBox();
             this.btnBrowse = new System.Windows.Forms.Button();
             this.cmbClassListsXml = new System.Windows.Forms.ComboBox();
@@ -531,7 +531,7 @@ namespace Pelrazo.Forms
             this.panel1.Controls.Add(this.lstViewCodesNames);
             this.panel1.Controls.Add(this.btnCancel);
             this.panel1.Controls.Add(this.btnUpdate);
-            this.panel1.Controls.Add(this.lblParaetersXml);
+            this.panel1.Controls.Add(this.lblParametersXml);
             this.panel1.Controls.Add(this.txtParametersXml);
             this.panel1.Controls.Add(this.btnBrowse);
             this.panel1.Controls.Add(this.cmbClassListsXml);
@@ -605,14 +605,14 @@ namespace Pelrazo.Forms
             this.btnUpdate.UseVisualStyleBackColor = true;
             this.btnUpdate.Click += new System.EventHandler(this.btnUpdate_Click);
             // 
-            // lblParaetersXml
+            // lblParametersXml
             // 
-            this.lblParaetersXml.Location = new System.Drawing.Point(4, 11);
-            this.lblParaetersXml.Name = "lblParaetersXml";
-            this.lblParaetersXml.Size = new System.Drawing.Size(85, 15);
-            this.lblParaetersXml.TabIndex = 15;
-            this.lblParaetersXml.Text = "Parameters Xml:";
-            this.lblParaetersXml.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
+            this.lblParametersXml.Location = new System.Drawing.Point(4, 11);
+            this.lblParametersXml.Name = "lblParametersXml";
+            this.lblParametersXml.Size = new System.Drawing.Size(85, 15);
+            this.lblParametersXml.TabIndex = 15;
+            this.lblParametersXml.Text = "Parameters Xml:";
+            this.lblParametersXml.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
             // 
             // txtParametersXml
             // 
