@@ -318,7 +318,6 @@ Module modSerialization
         If If(name Is Nothing, "", name).Length > 0 And reader.LocalName = name Then
             reader.Read()
         End If
-        Dim mIsEmpty As Boolean = reader.IsEmptyElement
         reader.MoveToContent()
 
         ' The loop also stops at an end tag or any non-element node.
