@@ -358,7 +358,6 @@ namespace Pelrazo.Classes
             IList<IList<BoundarySegment>> boundSegments = pSpatialElement.GetBoundarySegments(boundOptions);
 
             List<ElementId> elementIdList = new List<ElementId>();
-            List<BoundarySegment> boundarySegmentList = new List<BoundarySegment>();
 
             Level levelSpatialElement = ACVersionHandler.GetLevel(pSpatialElement);
             bool isParentPolygon = true;
@@ -527,7 +526,7 @@ namespace Pelrazo.Classes
                 {
                     InstanceBinding instanceBinding = Document.Application.Create.NewInstanceBinding(categorySet);
                     Definition dParameterDefinition = CreateOrGetParameterDefinition(pParameterInfo, Document);
-                    bool isBinding = Document.ParameterBindings.Insert(dParameterDefinition, instanceBinding, pParameterInfo.ParameterGroup);
+                    Document.ParameterBindings.Insert(dParameterDefinition, instanceBinding, pParameterInfo.ParameterGroup);
                 }
 
                 t.Commit();
