@@ -61,7 +61,7 @@ namespace Pelrazo
                 //
                 ACHelper.DeleteAreaElements(level.Name, areaPlan.Name);
                 List<Room> rooms = ACHelper.GetAllRoomsForLevelElevation(ACApplication.Document, levelElevation);
-                int createdAreaCount = ACHelper.CreateAreasOnRoomsInViewPlan(level, areaPlan, rooms, transaction);
+                ACHelper.CreateAreasOnRoomsInViewPlan(level, areaPlan, rooms, transaction);
                 transaction.Commit();
             }
             ACHelper.ShowInformation("Re-populate of areas info. to rooms was successful!");

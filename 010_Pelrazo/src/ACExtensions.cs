@@ -2,19 +2,10 @@ using System;
 using System.Collections.Generic;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Architecture;
-using AIC = Autodesk.Revit.DB.ExtensibleStorage;
-using Event = Autodesk.Revit.DB.Events;
-using ADM = Autodesk.Revit.DB.Mechanical;
 using Plumbing = Autodesk.Revit.DB.Plumbing;
 using Structure = Autodesk.Revit.DB.Structure;
-using AR = Autodesk.Revit.Attributes;
-using AU = Autodesk.Revit.UI;
 using Drawing = System.Drawing;
 using Expressions = System.Linq.Expressions;
-using Excp = Autodesk.Revit.Exceptions;
-using AE = Autodesk.Revit.ApplicationServices;
-using AUE = Autodesk.Revit.UI.Events;
-using AUS = Autodesk.Revit.UI.Selection;
 
 namespace Pelrazo
 {

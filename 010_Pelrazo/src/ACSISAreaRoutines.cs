@@ -972,7 +972,6 @@ namespace Pelrazo
             GeometryElement geometryElement = pElement.get_Geometry(geometryOptions);
             if (geometryElement != null)
             {
-                Document doc = pElement.Document;
                 if (pElement is Autodesk.Revit.DB.FamilyInstance)
                 {
                     LocationPoint locationPoint = pElement.Location as LocationPoint;
@@ -1076,7 +1075,6 @@ namespace Pelrazo
                             extrusionAnalyzer = ExtrusionAnalyzer.Create(solid, plane, XYZ.BasisZ);
                             Face extrusionBase = extrusionAnalyzer.GetExtrusionBase();
 
-                            List<double> distanceFromStartPoints = new List<double>();
                             foreach (EdgeArray curvesArray in extrusionBase.EdgeLoops)
                             {
                                 foreach (Edge edge in curvesArray)
