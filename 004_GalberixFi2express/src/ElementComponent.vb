@@ -53,7 +53,7 @@ Public Class ElementComponent : Inherits NamedAndDescribedStandardBase
     ''' </summary>
     <System.Xml.Serialization.XmlElementAttribute("fi2elementcomp_objektlink", Order:=170, Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> _
     <Fi2Collection("", "objectlink")> _
-    Public Property ObjektLinks() As New ObjectLinkCollection
+    Public Property ObjectLinks() As New ObjectLinkCollection
     <System.Xml.Serialization.XmlElementAttribute("fi2elementcomp_quantity", Order:=180, Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> _
     <Fi2Element("quantity")> _
     Public Property Quantity() As UnitValue
