@@ -29,12 +29,12 @@ Public Class Validator
             ' failure.
             Dim schemaref As String = root.GetAttribute("xsi:schemaLocation")
             ' schemaLocation="fi2express.xsd fi2express.txt"
-            Dim a1, a2 As String
+            Dim schemaNamespace, schemaUrl As String
 
             Try
-                a1 = schemaref.Split(" ")(0)
-                a2 = schemaref.Split(" ")(1)
-                doc.Schemas.Add(a1, a2)
+                schemaNamespace = schemaref.Split(" ")(0)
+                schemaUrl = schemaref.Split(" ")(1)
+                doc.Schemas.Add(schemaNamespace, schemaUrl)
 
                 Dim eventHandler As ValidationEventHandler = New ValidationEventHandler(AddressOf ValidationEventHandler)
                 ' Validate the doc, passing a reference to the schema.
