@@ -221,7 +221,7 @@ Public Class List
     Public Shared Function Load(ByVal listpath As String) As List
         ' A string that is not an absolute URI is taken as a file path: FileInfo is built only to
         ' reject malformed paths, and its exception is wrapped in an ArgumentException.
-        If System.Uri.IsWellFormedUriString(listpath, UriKind.Absolute) = False Then
+        If Not System.Uri.IsWellFormedUriString(listpath, UriKind.Absolute) Then
             Try
                 Dim fi As System.IO.FileInfo = New IO.FileInfo(listpath)
             Catch ex As Exception
@@ -270,7 +270,7 @@ Public Class List
         End If
 
         ' Validate that FolderAddress is a valid Uri
-        If System.Uri.IsWellFormedUriString(folderAddress, UriKind.Absolute) = False Then
+        If Not System.Uri.IsWellFormedUriString(folderAddress, UriKind.Absolute) Then
             ' Also reached for a Nothing folder address, since IsWellFormedUriString returns False
             ' for it.
             Throw New ArgumentException("Parametern 'FolderAddress' är inte en giltig uri")
