@@ -173,7 +173,7 @@ namespace Pelrazo.Classes
         {
             try
             {
-                if (pParameter != null && pParameter.IsReadOnly == false)
+                if (pParameter != null && !pParameter.IsReadOnly)
                 {
                     if ( isUpdateElseOverride )
                     {

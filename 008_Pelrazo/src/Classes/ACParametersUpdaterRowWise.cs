@@ -107,7 +107,7 @@ namespace Pelrazo.Classes
                 if (parameter != null)
                 {
                     // read-only parameters are skipped so that no error is raised
-                    if (parameter.IsReadOnly == false)
+                    if (!parameter.IsReadOnly)
                     {
                         if (parameter.Definition.ParameterType == ParameterType.Text)
                         {

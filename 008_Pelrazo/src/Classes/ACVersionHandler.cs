@@ -97,7 +97,7 @@ namespace Pelrazo.Classes
         {
             if (pElement == null) { return (null); }
 
-            if (GetCompilerResultsToGetLevel() == true)
+            if (GetCompilerResultsToGetLevel())
             {
                 object pObject = CompilerResultsToGetLevel.CompiledAssembly.CreateInstance("Pelrazo.ACGetLevel");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetLevel");
@@ -207,7 +207,7 @@ namespace Pelrazo.Classes
                 return (null);
             }
 
-            if (GetCompilerResultsToGetEndPoint() == true)
+            if (GetCompilerResultsToGetEndPoint())
             {
                 object pObject = CompilerResultsToGetEndPoint.CompiledAssembly.CreateInstance("Pelrazo.ACGetEndPoint");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetEndPoint");
@@ -308,7 +308,7 @@ namespace Pelrazo.Classes
         /// <returns></returns>
         public static Autodesk.Revit.DB.Line GetCreateBoundLine(Autodesk.Revit.DB.XYZ pStartPoint, Autodesk.Revit.DB.XYZ pEndPoint)
         {
-            if (GetCompilerResultsToCreateBoundLine() == true)
+            if (GetCompilerResultsToCreateBoundLine())
             {
                 object pObject = CompilerResultsToGetBoundLine.CompiledAssembly.CreateInstance("Pelrazo.ACCreateBoundLine");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("CreateBoundLine");
@@ -410,7 +410,7 @@ namespace Pelrazo.Classes
         /// <returns></returns>
         public static Autodesk.Revit.DB.Arc GetArc(Autodesk.Revit.DB.XYZ pStartPoint, Autodesk.Revit.DB.XYZ pEndPoint, Autodesk.Revit.DB.XYZ pMidPointOfArc)
         {
-            if (GetCompilerResultsToCreateArc() == true)
+            if (GetCompilerResultsToCreateArc())
             {
                 object pObject = CompilerResultsToGetArc.CompiledAssembly.CreateInstance("Pelrazo.ACCreateArc");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("CreateArc");
@@ -511,7 +511,7 @@ namespace Pelrazo.Classes
         /// <returns></returns>
         public static Autodesk.Revit.DB.GeometryElement GetTransformedGeometry(Autodesk.Revit.DB.LocationPoint pLocationPoint, Autodesk.Revit.DB.GeometryElement pGeometryElement)
         {
-            if (GetCompilerResultsToGetTransformedGeometry() == true)
+            if (GetCompilerResultsToGetTransformedGeometry())
             {
                 object pObject = CompilerResultsToGetTransformedGeometry.CompiledAssembly.CreateInstance("Pelrazo.ACGetTransformedGeometry");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetTransformedGeometry");
@@ -620,7 +620,7 @@ namespace Pelrazo.Classes
         /// <returns></returns>
         public static Autodesk.Revit.DB.Parameter GetParameterUsingName(Element pElement, string parameterName)
         {
-            if (GetCompilerResultsToGetParameterUsingName() == true)
+            if (GetCompilerResultsToGetParameterUsingName())
             {
                 object pObject = CompilerResultsToGetParameterUsingName.CompiledAssembly.CreateInstance("Pelrazo.ACGetParameterUsingName");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("GetParameterUsingName");
@@ -728,7 +728,7 @@ namespace Pelrazo.Classes
         /// <returns></returns>
         public static Autodesk.Revit.DB.Definition CreateDefinition(Autodesk.Revit.DB.DefinitionGroup pDefinitionGroupParameters, ACParameterInfo pParameterInfo)
         {
-            if (GetCompilerResultsToCreateDefinition() == true)
+            if (GetCompilerResultsToCreateDefinition())
             {
                 object pObject = CompilerResultsToCreateDefinition.CompiledAssembly.CreateInstance("Pelrazo.ACCreateDefinition");
                 MethodInfo pMethodInfo = pObject.GetType().GetMethod("CreateDefinition");

@@ -122,7 +122,7 @@ namespace Pelrazo.Forms
             if (this.XmlParameters == null)
             {
                 this.txtParametersXml.Text = "";
-                if (isWhileLoadingForm == false)
+                if (!isWhileLoadingForm)
                     ACHelper.ShowMessageInformation("Invalid xml file '" + pXmlPathFile + "'");
                 return;
             }
@@ -150,7 +150,7 @@ namespace Pelrazo.Forms
 
 
             // Only a file picked through Browse is persisted to settings.
-            if (isWriteSettingsXml == true)
+            if (isWriteSettingsXml)
             {
                 ACHelper.Settings.PelrazoParametersXmlPathFile = pXmlPathFile;
                 ACHelper.Settings.SaveSettingsToXml();                
@@ -269,7 +269,7 @@ namespace Pelrazo.Forms
                     ACHelper.ShowMessageInformation("Please select 'Parameters Xml'");
                     return;
                 }
-                if (System.IO.File.Exists(pXmlPathFile) == false)
+                if (!System.IO.File.Exists(pXmlPathFile))
                 {
                     ACHelper.ShowMessageInformation("Xml '" + pXmlPathFile + "' does not exist!'");
                     return;
