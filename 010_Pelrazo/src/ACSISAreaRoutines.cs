@@ -915,7 +915,7 @@ namespace Pelrazo
                             if (categoryName == "Doors" || categoryName == "Windows")
                             {
                                 ACOpening opening = GetOpeningDimensions(familyInstance, wallAngle, wallDepth);
-                                opening.isDoor = categoryName == "Doors";
+                                opening.IsDoor = categoryName == "Doors";
                                 openingsList.Add(opening);
                             }
                         }

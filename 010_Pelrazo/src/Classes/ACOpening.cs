@@ -40,7 +40,7 @@ namespace Pelrazo.Classes
         public XYZ TopRightPoint { get { return _topRightPoint; } set { _topRightPoint = value; } }
 
         private bool _isDoor;
-        public bool isDoor { get { return _isDoor; } set { _isDoor = value; } }
+        public bool IsDoor { get { return _isDoor; } set { _isDoor = value; } }
 
         public XYZ TopMidPoint { get { return TopLeftPoint.MidPointTo(TopRightPoint); } }
         public XYZ RightMidPoint { get { return TopRightPoint.MidPointTo(BottomRightPoint); } }
@@ -63,7 +63,7 @@ namespace Pelrazo.Classes
             BottomRightPoint = pOpening.BottomRightPoint;
             TopLeftPoint = pOpening.TopLeftPoint;
             TopRightPoint = pOpening.TopRightPoint;
-            isDoor = pOpening.isDoor;
+            IsDoor = pOpening.IsDoor;
         }
 
         public void Initialize()
@@ -77,7 +77,7 @@ namespace Pelrazo.Classes
             BottomRightPoint = XYZ.Zero;
             TopLeftPoint = XYZ.Zero;
             TopRightPoint = XYZ.Zero;
-            isDoor = false;
+            IsDoor = false;
         }
     }
 }
